@@ -578,16 +578,6 @@ Partial Module FormHelper
 #End Region
 
 #Region "Router: Sort"
-    Enum e__SortMode
-        Za
-        Az
-        MinuMaggi
-        MaggiMinu
-        AZInstallati
-        AZUpdatable
-
-    End Enum
-
     Public m_colSortorder As New Hashtable ' For the items in the ListView
     ''' <summary>
     ''' Lists start sorted Z to A until the user picks another mode.
