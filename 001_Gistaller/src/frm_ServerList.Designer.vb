@@ -29,6 +29,7 @@ Partial Class frm_ServerList
         Me.but_ServerIP = New System.Windows.Forms.Button
         Me.txt_ServerIP = New System.Windows.Forms.TextBox
         Me.Label2 = New System.Windows.Forms.Label
+        Me.but_Exit = New System.Windows.Forms.Button
         Me.SuspendLayout()
         '
         'lbx_ServerList
@@ -102,11 +103,21 @@ Partial Class frm_ServerList
         Me.Label2.TabIndex = 4
         Me.Label2.Text = "IP"
         '
+        'but_Exit
+        '
+        Me.but_Exit.Location = New System.Drawing.Point(182, 318)
+        Me.but_Exit.Name = "but_Exit"
+        Me.but_Exit.Size = New System.Drawing.Size(75, 23)
+        Me.but_Exit.TabIndex = 7
+        Me.but_Exit.Text = "Esci"
+        Me.but_Exit.UseVisualStyleBackColor = True
+        '
         'frm_ServerList
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
-        Me.ClientSize = New System.Drawing.Size(278, 323)
+        Me.ClientSize = New System.Drawing.Size(278, 350)
+        Me.Controls.Add(Me.but_Exit)
         Me.Controls.Add(Me.but_ServerIP)
         Me.Controls.Add(Me.txt_ServerIP)
         Me.Controls.Add(Me.Label2)
@@ -131,4 +142,5 @@ Partial Class frm_ServerList
     Friend WithEvents but_ServerIP As System.Windows.Forms.Button
     Friend WithEvents txt_ServerIP As System.Windows.Forms.TextBox
     Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents but_Exit As System.Windows.Forms.Button
 End Class

@@ -61,7 +61,7 @@ Public Class frm_ServerList
 
   End Sub
 
-  Private Sub but_Exit_Click(ByVal sender As Object, ByVal e As EventArgs)
+  Private Sub but_Exit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles but_Exit.Click
 
     Try
 

@@ -7,7 +7,11 @@ Namespace Global.GistCore
         Public Function GetActiveInstanceCount(ByVal p_GlobalData As GlobalData, ByVal p_name As String) As Integer
             Dim count As Integer = 0
             For Each p As Process In Process.GetProcesses()
-                If p.ProcessName.IndexOf(p_name, StringComparison.OrdinalIgnoreCase) >= 0 Then count += 1
+                Try
+                    If p.ProcessName.IndexOf(p_name, StringComparison.OrdinalIgnoreCase) >= 0 Then count += 1
+                Catch ex As InvalidOperationException
+                    ' the process ended while the list was read
+                End Try
             Next
             Logging.Writelog("GetActiveInstanceCount " & p_name & ": " & count.ToString)
             Return count

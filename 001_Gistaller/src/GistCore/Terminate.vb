@@ -28,7 +28,8 @@ Namespace Global.GistCore
                          Optional ByVal p_logMessage As String = Nothing)
             If p_GlobalData Is Nothing Then p_GlobalData = Global.Gistaller.GlobalVars.gv_GlobalData
             Logging.Writelog("AbEnd, code: " & p_code.ToString & ", user cancel: " & UserCancel.ToString)
-            If Not String.IsNullOrEmpty(p_traceInfo) Then Logging.Writelog("trace: " & p_traceInfo)
+            If String.IsNullOrEmpty(p_traceInfo) Then p_traceInfo = New StackTrace(1).ToString()
+            Logging.Writelog("trace: " & p_traceInfo)
             If Not String.IsNullOrEmpty(p_userMessage) Then Logging.Writelog("user message: " & p_userMessage)
             If Not String.IsNullOrEmpty(p_logMessage) Then Logging.Writelog("message: " & p_logMessage)
             If Not String.IsNullOrEmpty(p_userMessage) Then
