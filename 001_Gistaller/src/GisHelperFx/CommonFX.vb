@@ -5,12 +5,24 @@ Namespace Global.GisHelperFx
 
     Public Module CommonFX
 
+        ''' <summary>
+        ''' A version text ("2021.04.1", "[03.50]") as its four numbers; a missing or non-numeric
+        ''' part is 0.
+        ''' </summary>
         Public Function CFX_String2Ver(ByVal p_version As String) As s__Version
-            Throw New NotImplementedException("issue 3: Start-up data and wizard routing")
+            Dim parts(3) As Integer
+            Dim texts As String() = If(p_version, String.Empty).Trim().Trim("["c, "]"c).Split("."c)
+            For i As Integer = 0 To Math.Min(3, texts.Length - 1)
+                Integer.TryParse(texts(i).Trim(), parts(i))
+            Next
+            Return New s__Version With {.Major = parts(0), .Minor = parts(1), .BuildNumber = parts(2), .Revision = parts(3)}
         End Function
 
+        ''' <summary>A version as the packs write it: "2021.04.1", with the revision only when it is set.</summary>
         Public Function CFX_Ver2String(ByVal p_version As s__Version) As String
-            Throw New NotImplementedException("issue 3: Start-up data and wizard routing")
+            Dim text As String = p_version.Major.ToString() & "." & p_version.Minor.ToString("00") & "." & p_version.BuildNumber.ToString()
+            If p_version.Revision <> 0 Then text &= "." & p_version.Revision.ToString()
+            Return text
         End Function
 
         Public Function CFX_String2PaddedString(ByVal p_version As String) As String
