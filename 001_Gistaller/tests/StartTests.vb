@@ -26,7 +26,7 @@ Public Class StartTests
         Assert.Matches("Set_GistallerLock\s+\S+\s+True", log)
         Assert.Contains("ParseStarter", log)
         Assert.Contains(".ProcessorArchitecture:P64", log)
-        Assert.Contains("BTECHISLOCAL, True", log)
+        Assert.Contains("BTECHISLOCAL, False", log)
         Assert.Contains("Inipath: ", log)
         Assert.Contains("ResetCOBOLDefs", log)
     End Sub

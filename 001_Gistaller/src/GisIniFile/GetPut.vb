@@ -13,6 +13,19 @@ Namespace Global.GisIniFile
         Public EntryName As String = String.Empty
         Public DefaultValue As String = String.Empty
 
+        ''' <summary>The names of the file's sections, in file order (none when the file is missing).</summary>
+        Public ReadOnly Property Sections As List(Of String)
+            Get
+                Dim names As New List(Of String)
+                If Not File.Exists(FileName) Then Return names
+                For Each rawLine As String In File.ReadAllLines(FileName)
+                    Dim line As String = rawLine.Trim()
+                    If line.StartsWith("[") AndAlso line.EndsWith("]") Then names.Add(line.Substring(1, line.Length - 2).Trim())
+                Next
+                Return names
+            End Get
+        End Property
+
         ''' <summary>The entry's value, or DefaultValue when the file, section or entry is missing.</summary>
         Public ReadOnly Property GetValue As String
             Get

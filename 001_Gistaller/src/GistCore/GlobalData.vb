@@ -203,6 +203,10 @@ Namespace Global.GistCore
             Public GISTALLERDIR As String = String.Empty
             Public GIDESKDIR As String = String.Empty
             Public GISERVERDIR As String = String.Empty
+            ''' <summary>The folder of the COBOL runtimes of this PC, one sub-folder a platform.</summary>
+            Public COBOLDIR As String = String.Empty
+            ''' <summary>The COBOL line of this PC: "VERSION,folder".</summary>
+            Public COBOL As String = String.Empty
             Public AcuHostIPName As String = String.Empty
             Public AthinDefaultPort As Integer
             Public DebugLevel As e__DebugLevel
@@ -222,7 +226,10 @@ Namespace Global.GistCore
             Ini.GISacuini.AcuHost = "LOCALHOST"
         End Sub
 
-        ''' <summary>Derives every path of the run from the folders of the settings file.</summary>
+        ''' <summary>
+        ''' Derives every path of the run from the folders of the settings file, the COBOL paths
+        ''' from each COBOL's version folder.
+        ''' </summary>
         Public Sub ReAssignGlobalVars()
             Dim sys As GistallerSysData = gv_GSYS.GetGistallerSysData
             With Paths
@@ -242,6 +249,12 @@ Namespace Global.GistCore
                 .giserver_P.giserver = sys.GISERVERDIR
                 .giserver_P.giserverVerDir = Path.Combine(sys.GISERVERDIR, "ver")
             End With
+            For Each cobol As CobolData In {ActiveGIS.COBOL, GistallerCOBOL, UpdatingCOBOL}
+                Dim root As String = Path.Combine(sys.COBOLDIR, cobol.VersionFolder)
+                cobol.AcuRunExePath = Path.Combine(root, "bin", "wrun32.exe")
+                cobol.AcuConnectDir = Path.Combine(root, "acuconnect")
+                cobol.AliasPath = Path.Combine(cobol.AcuConnectDir, "alias.ini")
+            Next
         End Sub
 
     End Class

@@ -1,5 +1,6 @@
 Imports System.IO
 Imports GisTypeLib.Enums
+Imports GisTypeLib.Structures
 
 Namespace Global.GistCore
 
@@ -31,6 +32,8 @@ Namespace Global.GistCore
                 .GISTALLERDIR = SysFolder(sysPath, baseDir, "GISTALLERDIR")
                 .GIDESKDIR = SysFolder(sysPath, baseDir, "GIDESKDIR")
                 .GISERVERDIR = SysFolder(sysPath, baseDir, "GISERVERDIR")
+                .COBOLDIR = SysFolder(sysPath, baseDir, "COBOLDIR")
+                .COBOL = SysValue(sysPath, "COBOL", String.Empty)
                 .AcuHostIPName = SysValue(sysPath, "AcuHostIPName", "LOCALHOST")
                 .AthinDefaultPort = CInt(SysValue(sysPath, "AthinDefaultPort", "5632"))
                 .DebugLevel = CType(CInt(SysValue(sysPath, "DebugLevel", "0")), e__DebugLevel)
@@ -41,36 +44,166 @@ Namespace Global.GistCore
         End Function
 
         Private Function SysValue(ByVal p_file As String, ByVal p_entry As String, ByVal p_default As String) As String
+            Return IniValue(p_file, c_SysSection, p_entry, p_default)
+        End Function
+
+        ''' <summary>The value of an entry of an INI file, or p_default.</summary>
+        Friend Function IniValue(ByVal p_file As String, ByVal p_section As String, ByVal p_entry As String, ByVal p_default As String) As String
             Dim tf As New GisIniFile.GetPut
             tf.FileName = p_file
-            tf.SectionName = c_SysSection
+            tf.SectionName = p_section
             tf.EntryName = p_entry
             tf.DefaultValue = p_default
             Return tf.GetValue
+        End Function
+
+        ''' <summary>An entry that is on when it reads 1 or True.</summary>
+        Friend Function IniFlag(ByVal p_file As String, ByVal p_section As String, ByVal p_entry As String) As Boolean
+            Dim value As String = IniValue(p_file, p_section, p_entry, "0")
+            Return value = "1" OrElse String.Equals(value, "True", StringComparison.OrdinalIgnoreCase)
+        End Function
+
+        Friend Function IniSections(ByVal p_file As String) As List(Of String)
+            Return New GisIniFile.GetPut With {.FileName = p_file}.Sections
         End Function
 
         Private Function SysFolder(ByVal p_file As String, ByVal p_baseDir As String, ByVal p_entry As String) As String
             Return Path.GetFullPath(Path.Combine(p_baseDir, SysValue(p_file, p_entry, String.Empty)))
         End Function
 
+        ''' <summary>
+        ''' Reads the product list, elencoprodotti.ini in the installer folder: one section a product,
+        ''' named by the text the product combo shows, with NomeInterno, Nome and Desc. False when the
+        ''' list is missing. p_flag is not used (its callers pass False: the installer's own copy).
+        ''' </summary>
         Public Function Get_EleProdIni(ByVal p_GlobalData As GlobalData, ByVal p_flag As Boolean) As Boolean
-            Throw New NotImplementedException("issue 3: Start-up data and wizard routing")
+            Dim listPath As String = Path.Combine(p_GlobalData.gv_GSYS.GetGistallerSysData.GISTALLERDIR, "elencoprodotti.ini")
+            Logging.Writelog("Get_EleProdIni: " & listPath)
+            If Not File.Exists(listPath) Then Return False
+            p_GlobalData.Product.ElencoProdotti.Clear()
+            For Each name As String In IniSections(listPath)
+                Dim prod As New s__InfoProdotto
+                prod.NomeInterno = IniValue(listPath, name, "NomeInterno", String.Empty)
+                prod.Nome = IniValue(listPath, name, "Nome", name)
+                prod.Desc = IniValue(listPath, name, "Desc", String.Empty)
+                p_GlobalData.Product.ElencoProdotti(name) = prod
+                Logging.Writelog("product: " & name & " (" & prod.NomeInterno & ")")
+            Next
+            Return True
         End Function
 
+        ''' <summary>
+        ''' Reads GistSettings.ini in the installer folder, when there is one (GistSettingsIsOn):
+        ''' sections Unattended, GisLive and MultInstaller.
+        ''' </summary>
         Public Function Get_GistSettings(ByVal p_GlobalData As GlobalData) As Boolean
-            Throw New NotImplementedException("issue 3: Start-up data and wizard routing")
+            Dim setPath As String = Path.Combine(p_GlobalData.gv_GSYS.GetGistallerSysData.GISTALLERDIR, "GistSettings.ini")
+            p_GlobalData.GistSettingsIsOn = File.Exists(setPath)
+            Logging.Writelog("Get_GistSettings: " & setPath & ", present: " & p_GlobalData.GistSettingsIsOn.ToString)
+            If Not p_GlobalData.GistSettingsIsOn Then Return True
+            With p_GlobalData.GistSettings
+                .Unattended.IsOn = IniFlag(setPath, "Unattended", "IsOn")
+                .GisLive.IsOn = IniFlag(setPath, "GisLive", "IsOn")
+                .GisLive.Modo = CType(CInt(IniValue(setPath, "GisLive", "Modo", "0")), e__AutoManual)
+                .MultInstaller.IsOn = IniFlag(setPath, "MultInstaller", "IsOn")
+                .MultInstaller.IsFirstRun = IniFlag(setPath, "MultInstaller", "IsFirstRun")
+                .MultInstaller.NomeIpServer = IniValue(setPath, "MultInstaller", "NomeIpServer", String.Empty)
+                .MultInstaller.Sigla = IniValue(setPath, "MultInstaller", "Sigla", String.Empty)
+                .MultInstaller.PRODUCT_NextInstallName = IniValue(setPath, "MultInstaller", "PRODUCT_NextInstallName", String.Empty)
+                .MultInstaller.PRODUCT_InstallCount = CInt(IniValue(setPath, "MultInstaller", "PRODUCT_InstallCount", "0"))
+                Logging.Writelog("Unattended: " & .Unattended.IsOn.ToString & ", GisLive: " & .GisLive.IsOn.ToString &
+                                 ", MultInstaller: " & .MultInstaller.IsOn.ToString & ", first run: " & .MultInstaller.IsFirstRun.ToString)
+            End With
+            Return True
         End Function
 
-        Public Function Get_ProductPacks(ByVal p_flag As Boolean, ByVal p_path As String, ByVal p_GlobalData As GlobalData) As Boolean
-            Throw New NotImplementedException("issue 3: Start-up data and wizard routing")
+        ''' <summary>
+        ''' Adds the packs of a pack list to Product.ProductPacks: one section a pack, and a section
+        ''' "pack/item" for each of its auto items. The installer's own lists (p_installer True) are
+        ''' keyed "$AA_installatore_|name|version", go to InstallerPacks too and give
+        ''' SubProdottoInstaller; any other list keeps its section names as keys. False when the
+        ''' list is missing.
+        ''' </summary>
+        Public Function Get_ProductPacks(ByVal p_installer As Boolean, ByVal p_path As String, ByVal p_GlobalData As GlobalData) As Boolean
+            Logging.Writelog("Get_ProductPacks: " & p_path)
+            If Not File.Exists(p_path) Then Return False
+            Dim sections As List(Of String) = IniSections(p_path)
+            For Each name As String In sections
+                If name.Contains("/") Then Continue For
+                Dim pack As New s__ProductPacking
+                pack.Name = IniValue(p_path, name, "Name", name)
+                pack.BundleDesc = IniValue(p_path, name, "BundleDesc", pack.Name)
+                pack.PackDesc = IniValue(p_path, name, "PackDesc", String.Empty)
+                pack.SubProdotto = IniValue(p_path, name, "SubProdotto", String.Empty)
+                pack.DirProdotto = IniValue(p_path, name, "DirProdotto", pack.Name)
+                pack.DllModule = IniValue(p_path, name, "DllModule", String.Empty)
+                pack.V_product = IniValue(p_path, name, "V_product", String.Empty)
+                pack.V_Minime = IniValue(p_path, name, "V_Minime", String.Empty)
+                pack.GiornoPack_s = IniValue(p_path, name, "GiornoPack", String.Empty)
+                pack.Gistallertype = CType([Enum].Parse(GetType(e__GistallerType), IniValue(p_path, name, "Gistallertype", "BaseTest"), True), e__GistallerType)
+                pack.ShowOnlyInstPack = IniFlag(p_path, name, "ShowOnlyInstPack")
+                pack.ShowSameYearPack = IniFlag(p_path, name, "ShowSameYearPack")
+                pack.ForceApplInstaller = IniFlag(p_path, name, "ForceApplInstaller")
+                pack.ContainerIsFolderGisUpdates = IniFlag(p_path, name, "ContainerIsFolderGisUpdates")
+                pack.ContainerIsFolderGistaller = p_installer
+                pack.ListaAutoListViewItem = New Hashtable
+                For Each itemName As String In sections
+                    If Not itemName.StartsWith(name & "/") Then Continue For
+                    Dim item As New s__AutoListViewItem
+                    item.Desc = IniValue(p_path, itemName, "Desc", String.Empty)
+                    item.Versione = IniValue(p_path, itemName, "Versione", String.Empty)
+                    item.Minima = IniValue(p_path, itemName, "Minima", String.Empty)
+                    item.Data = IniValue(p_path, itemName, "Data", String.Empty)
+                    item.InstallManager = IniValue(p_path, itemName, "InstallManager", String.Empty)
+                    item.InstallGroup = IniValue(p_path, itemName, "InstallGroup", String.Empty)
+                    item.ListViewShowCondition = IniValue(p_path, itemName, "ListViewShowCondition", String.Empty)
+                    item.ListViewUnsupportedOS = IniValue(p_path, itemName, "ListViewUnsupportedOS", String.Empty)
+                    pack.ListaAutoListViewItem(itemName.Substring(name.Length + 1)) = item
+                Next
+                Dim key As String = If(p_installer, "$AA_installatore_|" & pack.Name & "|" & pack.V_product, name)
+                p_GlobalData.Product.ProductPacks(key) = pack
+                If p_installer Then
+                    p_GlobalData.Product.InstallerPacks(key) = pack
+                    p_GlobalData.Product.SubProdottoInstaller = pack.SubProdotto
+                End If
+                Logging.Writelog("pack: " & key)
+            Next
+            Return True
         End Function
 
+        ''' <summary>
+        ''' Sets the active COBOL platform from its line "VERSION,folder" (e.g. "MICROFOCUS_9032,900"):
+        ''' p_SetLine, or when that is empty the settings file's COBOL line. The active, installer and
+        ''' updating COBOL take it, and their paths follow (GlobalData.ReAssignGlobalVars). p_flag is
+        ''' not used (its callers pass False).
+        ''' </summary>
         Public Sub Set_ActiveCOBOL(ByVal p_GlobalData As GlobalData, ByVal p_SetLine As String, ByVal p_Logger As StreamWriter, ByVal p_flag As Boolean)
-            Throw New NotImplementedException("issue 3: Start-up data and wizard routing")
+            Dim line As String = CobolLine(p_GlobalData, p_SetLine)
+            SetCobol(p_GlobalData.ActiveGIS.COBOL, line)
+            SetCobol(p_GlobalData.GistallerCOBOL, line)
+            SetCobol(p_GlobalData.UpdatingCOBOL, line)
+            p_GlobalData.ReAssignGlobalVars()
+            p_Logger.WriteLine("Set_ActiveCOBOL: " & line & ", runtime: " & p_GlobalData.ActiveGIS.COBOL.AcuRunExePath)
         End Sub
 
+        ''' <summary>Sets the COBOL of the last run (UpdatingCOBOL) from its line, as Set_ActiveCOBOL.</summary>
         Public Sub Set_LastrunCOBOL(ByVal p_GlobalData As GlobalData, ByVal p_SetLine As String, ByVal p_Logger As StreamWriter)
-            Throw New NotImplementedException("issue 3: Start-up data and wizard routing")
+            Dim line As String = CobolLine(p_GlobalData, p_SetLine)
+            SetCobol(p_GlobalData.UpdatingCOBOL, line)
+            p_GlobalData.ReAssignGlobalVars()
+            p_Logger.WriteLine("Set_LastrunCOBOL: " & line & ", runtime: " & p_GlobalData.UpdatingCOBOL.AcuRunExePath)
+        End Sub
+
+        Private Function CobolLine(ByVal p_GlobalData As GlobalData, ByVal p_SetLine As String) As String
+            If String.IsNullOrEmpty(p_SetLine) Then Return p_GlobalData.gv_GSYS.GetGistallerSysData.COBOL
+            Return p_SetLine
+        End Function
+
+        Private Sub SetCobol(ByVal p_cobol As GlobalData.CobolData, ByVal p_line As String)
+            Dim parts As String() = p_line.Split(","c)
+            p_cobol.SetLine = p_line
+            p_cobol.Version = If(parts(0).Trim() = String.Empty, Nothing, CType([Enum].Parse(GetType(e__COBOL), parts(0).Trim(), True), e__COBOL))
+            p_cobol.VersionFolder = If(parts.Length > 1, parts(1).Trim(), String.Empty)
         End Sub
 
         Public Function Get_PreAppli(ByVal p_GlobalData As GlobalData) As Boolean
