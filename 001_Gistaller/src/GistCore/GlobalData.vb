@@ -207,6 +207,8 @@ Namespace Global.GistCore
             Public COBOLDIR As String = String.Empty
             ''' <summary>The COBOL line of this PC: "VERSION,folder".</summary>
             Public COBOL As String = String.Empty
+            ''' <summary>The server-name history, beside the settings file.</summary>
+            Public SERVERHISTORY As String = String.Empty
             Public AcuHostIPName As String = String.Empty
             Public AthinDefaultPort As Integer
             Public DebugLevel As e__DebugLevel

@@ -18,10 +18,12 @@ Namespace Global.GistCore
         Public Const m_LastInstalledName As String = "GIST_LASTINSTALLED"
 
         Private Const c_SysSection As String = "GISTALLERSYS"
+        Private Const c_HistorySection As String = "ServerNames"
 
         ''' <summary>
-        ''' Reads the settings file that the environment variable GISTALLERSYS names. Relative
-        ''' folders in it are taken from the settings file's folder. False when there is none.
+        ''' Reads the settings file that the environment variable GISTALLERSYS names, and the
+        ''' server-name history beside it. Relative folders in it are taken from the settings file's
+        ''' folder. False when there is none.
         ''' </summary>
         Public Function Get_GISTALLERSYS(ByVal p_GlobalData As GlobalData) As Boolean
             Dim sysPath As String = Environment.GetEnvironmentVariable("GISTALLERSYS")
@@ -39,7 +41,9 @@ Namespace Global.GistCore
                 .DebugLevel = CType(CInt(SysValue(sysPath, "DebugLevel", "0")), e__DebugLevel)
                 .GISELCOBOLMODE = CType([Enum].Parse(GetType(e__SelCobolMode), SysValue(sysPath, "GISELCOBOLMODE", "Default"), True), e__SelCobolMode)
                 Terminate.DebugLevel = .DebugLevel
+                .SERVERHISTORY = Path.Combine(baseDir, "servernames.ini")
             End With
+            Get_ServerNamesHistory(p_GlobalData)
             Return True
         End Function
 
@@ -214,9 +218,41 @@ Namespace Global.GistCore
             Throw New NotImplementedException("issue 4: Server, sigle and the package list")
         End Function
 
+        ''' <summary>
+        ''' Puts the chosen server (UIforms.NomeIpServer) first in the server-name history and
+        ''' saves the history (servernames.ini beside the settings file, at most 10 names), so
+        ''' that the next run offers it.
+        ''' </summary>
         Public Function Update_ServerNamesHistory(ByVal p_GlobalData As GlobalData) As Boolean
-            Throw New NotImplementedException("issue 4: Server, sigle and the package list")
+            With p_GlobalData.UIforms
+                If .NomeIpServer <> String.Empty Then
+                    .ServerNameHistory.Remove(.NomeIpServer)
+                    .ServerNameHistory.Insert(0, .NomeIpServer)
+                    If .ServerNameHistory.Count > 10 Then .ServerNameHistory.RemoveRange(10, .ServerNameHistory.Count - 10)
+                End If
+                .ServerNameHistoryCount = .ServerNameHistory.Count
+                Dim lines As New List(Of String) From {"[" & c_HistorySection & "]"}
+                For i As Integer = 0 To .ServerNameHistory.Count - 1
+                    lines.Add("Name" & i.ToString & "=" & .ServerNameHistory(i))
+                Next
+                File.WriteAllLines(p_GlobalData.gv_GSYS.GetGistallerSysData.SERVERHISTORY, lines)
+                Logging.Writelog("Update_ServerNamesHistory: " & String.Join(", ", .ServerNameHistory))
+            End With
+            Return True
         End Function
+
+        Private Sub Get_ServerNamesHistory(ByVal p_GlobalData As GlobalData)
+            Dim historyPath As String = p_GlobalData.gv_GSYS.GetGistallerSysData.SERVERHISTORY
+            With p_GlobalData.UIforms
+                .ServerNameHistory.Clear()
+                Do
+                    Dim name As String = IniValue(historyPath, c_HistorySection, "Name" & .ServerNameHistory.Count.ToString, String.Empty)
+                    If name = String.Empty Then Exit Do
+                    .ServerNameHistory.Add(name)
+                Loop
+                .ServerNameHistoryCount = .ServerNameHistory.Count
+            End With
+        End Sub
 
         Public Function Set_Pre(ByVal p_GlobalData As GlobalData) As Boolean
             Throw New NotImplementedException("issue 5: Installation")
