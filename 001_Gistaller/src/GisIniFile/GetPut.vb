@@ -3,8 +3,8 @@ Imports System.IO
 Namespace Global.GisIniFile
 
     ''' <summary>
-    ''' Reads one entry of an INI text file: [Section] lines, then Entry=Value lines; names in any
-    ''' case, lines that start with ; are comments.
+    ''' Reads and writes one entry of an INI text file: [Section] lines, then Entry=Value lines;
+    ''' names in any case, lines that start with ; are comments.
     ''' </summary>
     Public Class GetPut
 
@@ -45,6 +45,37 @@ Namespace Global.GisIniFile
                 Return DefaultValue
             End Get
         End Property
+
+        ''' <summary>
+        ''' Writes the entry's value, adding the entry at the end of its section, or the section at
+        ''' the end of the file, where they are missing.
+        ''' </summary>
+        Public Sub PutValue(ByVal p_value As String)
+            Dim lines As New List(Of String)
+            If File.Exists(FileName) Then lines.AddRange(File.ReadAllLines(FileName))
+            Dim insertAt As Integer = -1
+            For i As Integer = 0 To lines.Count - 1
+                Dim line As String = lines(i).Trim()
+                If line.StartsWith("[") AndAlso line.EndsWith("]") Then
+                    If insertAt >= 0 Then Exit For
+                    If String.Equals(line.Substring(1, line.Length - 2).Trim(), SectionName, StringComparison.OrdinalIgnoreCase) Then insertAt = i + 1
+                ElseIf insertAt >= 0 AndAlso line <> String.Empty Then
+                    Dim eq As Integer = line.IndexOf("="c)
+                    If eq > 0 AndAlso String.Equals(line.Substring(0, eq).Trim(), EntryName, StringComparison.OrdinalIgnoreCase) Then
+                        lines(i) = EntryName & "=" & p_value
+                        File.WriteAllLines(FileName, lines)
+                        Return
+                    End If
+                    insertAt = i + 1
+                End If
+            Next
+            If insertAt < 0 Then
+                lines.Add("[" & SectionName & "]")
+                insertAt = lines.Count
+            End If
+            lines.Insert(insertAt, EntryName & "=" & p_value)
+            File.WriteAllLines(FileName, lines)
+        End Sub
 
     End Class
 

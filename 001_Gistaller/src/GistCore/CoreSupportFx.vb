@@ -1,3 +1,4 @@
+Imports System.IO
 Imports GisTypeLib.Enums
 
 Namespace Global.GistCore
@@ -38,8 +39,18 @@ Namespace Global.GistCore
             Return True
         End Function
 
+        ''' <summary>The GIS servers (RemoteExecute), by name: "name@address" each.</summary>
         Public Function GetPCList(ByVal p_GlobalData As GlobalData) As SortedList
-            Throw New NotImplementedException("issue 4: Server, sigle and the package list")
+            Dim servers As New SortedList
+            Dim serversDir As String = p_GlobalData.gv_GSYS.GetGistallerSysData.SERVERSDIR
+            If Directory.Exists(serversDir) Then
+                For Each folder As String In Directory.GetDirectories(serversDir)
+                    Dim name As String = Path.GetFileName(folder)
+                    servers(name) = name & "@" & Storage.IniValue(Path.Combine(folder, "server.ini"), "Server", "Address", String.Empty)
+                Next
+            End If
+            Logging.Writelog("GetPCList: " & servers.Count.ToString)
+            Return servers
         End Function
 
     End Module

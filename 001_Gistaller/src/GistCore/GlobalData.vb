@@ -203,6 +203,8 @@ Namespace Global.GistCore
             Public GISTALLERDIR As String = String.Empty
             Public GIDESKDIR As String = String.Empty
             Public GISERVERDIR As String = String.Empty
+            ''' <summary>The folder that stands for the GIS servers of the network: one sub-folder a server.</summary>
+            Public SERVERSDIR As String = String.Empty
             ''' <summary>The folder of the COBOL runtimes of this PC, one sub-folder a platform.</summary>
             Public COBOLDIR As String = String.Empty
             ''' <summary>The COBOL line of this PC: "VERSION,folder".</summary>

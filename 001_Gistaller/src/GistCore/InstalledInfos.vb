@@ -14,7 +14,7 @@ Namespace Global.GistCore
         ''' client, this PC stands as the selected server.
         ''' </summary>
         Public Function GetInstallationInfo(ByVal p_GlobalData As GlobalData) As Boolean
-            Dim listPath As String = Path.Combine(p_GlobalData.Paths.GiDesk_P.GiDeskDir, "installazioni.ini")
+            Dim listPath As String = InstallationsList(p_GlobalData)
             Logging.Writelog("GetInstallationInfo: " & listPath)
             With p_GlobalData.ActiveGIS
                 .Installazioni.Clear()
@@ -44,6 +44,22 @@ Namespace Global.GistCore
                 Logging.Writelog("installations: " & .Installazioni.Count.ToString & ", local: " & .LocalCount.ToString)
             End With
             Return True
+        End Function
+
+        ''' <summary>The local installations of this PC (those with no Server), in file order.</summary>
+        Friend Function LocalInstallations(ByVal p_GlobalData As GlobalData) As List(Of s__Installation_SiglaIni)
+            Dim listPath As String = InstallationsList(p_GlobalData)
+            Dim result As New List(Of s__Installation_SiglaIni)
+            For Each sigla As String In Storage.IniSections(listPath)
+                If Storage.IniValue(listPath, sigla, "Server", String.Empty) = String.Empty AndAlso p_GlobalData.ActiveGIS.Installazioni.ContainsKey(sigla) Then
+                    result.Add(CType(p_GlobalData.ActiveGIS.Installazioni(sigla), s__Installation_SiglaIni))
+                End If
+            Next
+            Return result
+        End Function
+
+        Private Function InstallationsList(ByVal p_GlobalData As GlobalData) As String
+            Return Path.Combine(p_GlobalData.Paths.GiDesk_P.GiDeskDir, "installazioni.ini")
         End Function
 
     End Module

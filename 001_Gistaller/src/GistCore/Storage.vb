@@ -35,6 +35,7 @@ Namespace Global.GistCore
                 .GIDESKDIR = SysFolder(sysPath, baseDir, "GIDESKDIR")
                 .GISERVERDIR = SysFolder(sysPath, baseDir, "GISERVERDIR")
                 .COBOLDIR = SysFolder(sysPath, baseDir, "COBOLDIR")
+                .SERVERSDIR = SysFolder(sysPath, baseDir, "SERVERSDIR")
                 .COBOL = SysValue(sysPath, "COBOL", String.Empty)
                 .AcuHostIPName = SysValue(sysPath, "AcuHostIPName", "LOCALHOST")
                 .AthinDefaultPort = CInt(SysValue(sysPath, "AthinDefaultPort", "5632"))
@@ -210,14 +211,6 @@ Namespace Global.GistCore
             p_cobol.VersionFolder = If(parts.Length > 1, parts(1).Trim(), String.Empty)
         End Sub
 
-        Public Function Get_PreAppli(ByVal p_GlobalData As GlobalData) As Boolean
-            Throw New NotImplementedException("issue 4: Server, sigle and the package list")
-        End Function
-
-        Public Function Get_gisrootini(ByVal p_GlobalData As GlobalData, ByVal p_path As String) As Boolean
-            Throw New NotImplementedException("issue 4: Server, sigle and the package list")
-        End Function
-
         ''' <summary>
         ''' Puts the chosen server (UIforms.NomeIpServer) first in the server-name history and
         ''' saves the history (servernames.ini beside the settings file, at most 10 names), so
@@ -254,8 +247,47 @@ Namespace Global.GistCore
             End With
         End Sub
 
+        ''' <summary>
+        ''' Reads the server's gisroot.ini (section gisrootini, GisAppliRootPath). False when it is
+        ''' missing.
+        ''' </summary>
+        Public Function Get_gisrootini(ByVal p_GlobalData As GlobalData, ByVal p_path As String) As Boolean
+            Logging.Writelog("Get_gisrootini: " & p_path)
+            If Not File.Exists(p_path) Then Return False
+            p_GlobalData.Ini.gisrootini.GisAppliRootPath = IniValue(p_path, "gisrootini", "GisAppliRootPath", String.Empty)
+            Return True
+        End Function
+
+        ''' <summary>
+        ''' Reads the pre-selection (pre_appli.ini in GISTEMP, written by Set_Pre) when there is one:
+        ''' the sigla and the server chosen before, into GistSettings.MultInstaller.
+        ''' </summary>
+        Public Function Get_PreAppli(ByVal p_GlobalData As GlobalData) As Boolean
+            Dim prePath As String = PreAppliPath(p_GlobalData)
+            Logging.Writelog("Get_PreAppli: " & prePath)
+            If Not File.Exists(prePath) Then Return True
+            With p_GlobalData.GistSettings.MultInstaller
+                .Sigla = IniValue(prePath, "Pre", "Sigla", .Sigla)
+                .NomeIpServer = IniValue(prePath, "Pre", "NomeIpServer", .NomeIpServer)
+            End With
+            Return True
+        End Function
+
+        ''' <summary>Saves the pre-selection (GistSettings.MultInstaller's sigla and server) in pre_appli.ini.</summary>
         Public Function Set_Pre(ByVal p_GlobalData As GlobalData) As Boolean
-            Throw New NotImplementedException("issue 5: Installation")
+            Dim prePath As String = PreAppliPath(p_GlobalData)
+            Logging.Writelog("Set_Pre: " & prePath)
+            With p_GlobalData.GistSettings.MultInstaller
+                Dim tf As New GisIniFile.GetPut With {.FileName = prePath, .SectionName = "Pre", .EntryName = "Sigla"}
+                tf.PutValue(.Sigla)
+                tf.EntryName = "NomeIpServer"
+                tf.PutValue(.NomeIpServer)
+            End With
+            Return True
+        End Function
+
+        Private Function PreAppliPath(ByVal p_GlobalData As GlobalData) As String
+            Return Path.Combine(p_GlobalData.gv_GSYS.GetGistallerSysData.GISTEMP, "pre_appli.ini")
         End Function
 
         Public Function Update_GISTALLERSYS_MUI(ByVal p_GlobalData As GlobalData) As Boolean
