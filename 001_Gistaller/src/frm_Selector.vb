@@ -38,6 +38,14 @@ Public Class frm_Selector
 #Region " FORM EVENT PROCEDURES "
 
   ''' <summary>
+  ''' Under Mono, ShowDialog disables every open form, this one too when it was shown before
+  ''' (PreSettings shows it, the starters show it again as a dialog); it is enabled again here.
+  ''' </summary>
+  Private Sub frm_Selector_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+    If Me.Visible AndAlso Me.Modal AndAlso Not Me.Enabled Then Me.Enabled = True
+  End Sub
+
+  ''' <summary>
   ''' Disattivazione chiusura con menu dell'UI
   ''' </summary>
   Public Sub frm_Selector_Closing(ByVal sender As System.Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
