@@ -27,8 +27,8 @@ Namespace Global.GistCore
         ''' Brings into the temporary info folder what the chosen server (UIforms.NomeIpServer) holds:
         ''' its sigla list (siglist.txt, one sigla a line), the info file of each sigla
         ''' (sigla_product.ini), its pack list (gistlproserver.ini) and gisroot.ini. For the local
-        ''' installer, or this PC as the server, they come from the local sigle of this PC. False when
-        ''' the server is not found; its sigla list is then empty.
+        ''' installer, or this PC as the server, they come from the local sigle of this PC and its
+        ''' GiDesk folder. False when the server is not found; its sigla list is then empty.
         ''' </summary>
         Public Function Get_ExistDirInstalledSigInfo(ByVal p_GlobalData As GlobalData) As Boolean
             Dim infoDir As String = p_GlobalData.Paths.GisTmpInfoserverDir
@@ -42,6 +42,8 @@ Namespace Global.GistCore
                                        {"SiglaNome=" & inst.Sigla, "SiglaVinstallata=" & CommonFX.CFX_Ver2String(inst.GiDesk.Version), "SiglaRadice=" & inst.GiSLocal.GisRootPath})
                 Next
                 File.WriteAllLines(p_GlobalData.Paths.ServerSigListTempPath, sigle)
+                CopyIfThere(Path.Combine(p_GlobalData.Paths.GiDesk_P.GiDeskDir, "gistlproserver.ini"), p_GlobalData.Paths.ServerProListTempPath)
+                CopyIfThere(Path.Combine(p_GlobalData.Paths.GiDesk_P.GiDeskDir, "gisroot.ini"), p_GlobalData.Paths.gisrootiniTmpPath)
                 Return True
             End If
             Dim folder As String = ServerFolder(p_GlobalData, p_GlobalData.UIforms.NomeIpServer)
@@ -56,6 +58,10 @@ Namespace Global.GistCore
             If Not File.Exists(p_GlobalData.Paths.ServerSigListTempPath) Then File.WriteAllText(p_GlobalData.Paths.ServerSigListTempPath, String.Empty)
             Return True
         End Function
+
+        Private Sub CopyIfThere(ByVal p_from As String, ByVal p_to As String)
+            If File.Exists(p_from) Then File.Copy(p_from, p_to, True)
+        End Sub
 
         Public Function GistUserLocks_GetSet(ByVal p_GlobalData As GlobalData) As Boolean
             Throw New NotImplementedException("issue 5: Installation")
