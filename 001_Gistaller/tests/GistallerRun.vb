@@ -1,56 +1,71 @@
 Imports System.IO
+Imports System.Threading
 Imports Xunit
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
 ''' Runs Gistaller.exe as a child process on a copy of the sample environment in stubs/, under
-''' the test run's display, pressing the given keys in whatever box it shows.
+''' the test run's display, and works its windows with xdotool steps ("key alt+e", ...).
 ''' </summary>
 Friend Class GistallerRun
 
+    ''' <summary>Esci, then Yes in its confirmation.</summary>
+    Public Shared ReadOnly EsciYes As String() = {"key alt+e", "key Tab", "key Return"}
+    ''' <summary>The user-cancel code 2147483583 as the process ends with it (its low byte).</summary>
+    Public Const UserCancelCode As Integer = 191
+
     Public ReadOnly Sample As String
-    Public ExitCode As Integer
+    ''' <summary>The settings file that GISTALLERSYS names; Nothing leaves the variable unset.</summary>
+    Public Settings As String
 
     Public Sub New()
         Sample = Path.Combine(Path.GetTempPath(), "gistaller-test-" & Guid.NewGuid().ToString("N"))
         CopyDir(Path.GetFullPath(Path.Combine(AppContext.BaseDirectory, "..", "..", "..", "..", "..", "stubs")), Sample)
+        Settings = Path.Combine(Sample, "gistallersys.ini")
     End Sub
-
-    Public ReadOnly Property SettingsFile As String
-        Get
-            Return Path.Combine(Sample, "gistallersys.ini")
-        End Get
-    End Property
 
     Public ReadOnly Property Log As String
         Get
             Dim logPath As String = Path.Combine(Sample, "temp", "Gistaller.logs", "logclient", "Gistaller.log")
-            Return If(File.Exists(logPath), File.ReadAllText(logPath), String.Empty)
+            If Not File.Exists(logPath) Then Return String.Empty
+            Using reader As New StreamReader(New FileStream(logPath, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+                Return reader.ReadToEnd()
+            End Using
         End Get
     End Property
 
-    ''' <summary>Starts the program, presses p_keys (xdotool names) until it ends, returns its exit code.</summary>
-    Public Function Run(ByVal p_keys As String, ByVal p_settings As String, ByVal ParamArray p_args() As String) As Integer
+    ''' <summary>
+    ''' Starts the program with p_args, waits until its log holds p_waitFor (when given), then
+    ''' runs each xdotool step in turn and returns the exit code.
+    ''' </summary>
+    Public Function Run(ByVal p_args As String(), ByVal p_waitFor As String, ByVal ParamArray p_steps As String()) As Integer
         Dim info As New ProcessStartInfo("mono")
         info.Arguments = """" & Path.Combine(AppContext.BaseDirectory, "Gistaller.exe") & """ " & String.Join(" ", p_args)
         info.UseShellExecute = False
         info.EnvironmentVariables("MONO_IOMAP") = "all"
-        If p_settings Is Nothing Then
+        If Settings Is Nothing Then
             info.EnvironmentVariables.Remove("GISTALLERSYS")
         Else
-            info.EnvironmentVariables("GISTALLERSYS") = p_settings
+            info.EnvironmentVariables("GISTALLERSYS") = Settings
         End If
         Using p As Process = Process.Start(info)
             Dim waited As Integer = 0
-            Do Until p.WaitForExit(700)
-                waited += 700
-                If waited > 30000 Then p.Kill() : Throw New TimeoutException("Gistaller did not end")
-                If p_keys <> String.Empty Then Process.Start("xdotool", "key " & p_keys).WaitForExit()
+            Do While p_waitFor <> String.Empty AndAlso Not Log.Contains(p_waitFor) AndAlso Not p.HasExited AndAlso waited < 30000
+                Thread.Sleep(250)
+                waited += 250
             Loop
-            ExitCode = p.ExitCode
+            For Each stepArgs As String In p_steps
+                Thread.Sleep(1500)
+                If p.HasExited Then Exit For
+                Process.Start("xdotool", stepArgs).WaitForExit()
+            Next
+            If Not p.WaitForExit(30000) Then
+                p.Kill()
+                Throw New TimeoutException("Gistaller did not end; log:" & vbLf & Log)
+            End If
+            Return p.ExitCode
         End Using
-        Return ExitCode
     End Function
 
     Public Sub WriteFile(ByVal p_relative As String, ByVal p_text As String)

@@ -4,19 +4,20 @@ Imports Xunit
 ''' <summary>Issue 2's jobs: the start with no argument, the start-up checks and their error ends.</summary>
 Public Class StartTests
 
+    Private Const Starter As String = "/STARTER:SETUP,P1,S1"
+
     <Fact>
     Public Sub NoArgument_ShowsTheVersionBoxAndEndsWith0()
         Dim run As New GistallerRun()
-        Assert.Equal(0, run.Run("Return", run.SettingsFile))
-        Assert.Contains("Get_CommandParms", run.Log)
+        Assert.Equal(0, run.Run({}, "Get_CommandParms", "key Return"))
     End Sub
 
     <Theory>
-    <InlineData("/STARTER:SETUP,P1,S1")>
+    <InlineData(Starter)>
     <InlineData("/STARTER:GISETUPPRE,P1,S0")>
     Public Sub Starter_RunsTheChecksAndReadsBootAndGistIni(ByVal p_starter As String)
         Dim run As New GistallerRun()
-        run.Run("Return", run.SettingsFile, p_starter)
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({p_starter}, "while not oK", GistallerRun.EsciYes))
         Dim log As String = run.Log
         Assert.Contains("Assemblies attivi", log)
         Assert.Contains("Gistaller.......................: ", log)
@@ -24,35 +25,36 @@ Public Class StartTests
             Assert.Contains(stage, log)
         Next
         Assert.Matches("Set_GistallerLock\s+\S+\s+True", log)
-        Assert.Contains("ParseStarter", log)
+        Assert.Matches("ParseStarter\s+\S+\s+True", log)
         Assert.Contains(".ProcessorArchitecture:P64", log)
         Assert.Contains("BTECHISLOCAL, False", log)
-        Assert.Contains("Inipath: ", log)
-        Assert.Contains("ResetCOBOLDefs", log)
+        Assert.Contains("gv_GlobalData.Modes.GistallerType: ", log)
     End Sub
 
     <Fact>
     Public Sub ErrorPaths_EndWithTheirCodeAndSayWhy()
         ' an unknown option
         Dim run As New GistallerRun()
-        Assert.Equal(1, run.Run("Return", run.SettingsFile, "/UNKNOWN"))
-        Assert.Matches("Get_CommandParms[\s\S]*AbEnd, code: 1", run.Log)
+        Assert.Equal(1, run.Run({"/UNKNOWN"}, "Get_CommandParms", "key Return"))
+        Assert.Matches("Get_CommandParms[\s\S]*AbEnd, code: 1[\s\S]*Get_CommandParms", run.Log)
 
-        ' more than five arguments
+        ' more than five arguments: two boxes
         run = New GistallerRun()
-        Assert.Equal(1, run.Run("Return", run.SettingsFile, "a", "b", "c", "d", "e", "f"))
-        Assert.Matches("Get_CommandParms[\s\S]*AbEnd, code: 1", run.Log)
+        Assert.Equal(1, run.Run({"a", "b", "c", "d", "e", "f"}, "Get_CommandParms", "key Return", "key Return"))
+        Assert.Matches("AbEnd, code: 1[\s\S]*Get_CommandParms", run.Log)
 
         ' GISTALLERSYS unset, or naming no file: code 2 and no log
         run = New GistallerRun()
-        Assert.Equal(2, run.Run(String.Empty, Nothing, "/STARTER:SETUP,P1,S1"))
-        Assert.Equal(2, run.Run(String.Empty, Path.Combine(run.Sample, "missing.ini"), "/STARTER:SETUP,P1,S1"))
+        run.Settings = Nothing
+        Assert.Equal(2, run.Run({Starter}, String.Empty))
+        run.Settings = Path.Combine(run.Sample, "missing.ini")
+        Assert.Equal(2, run.Run({Starter}, String.Empty))
         Assert.Equal(String.Empty, run.Log)
 
         ' an unknown gTipoGist ends with its message, and the lock file and gisboot.ini go
         run = New GistallerRun()
-        run.WriteFile(Path.Combine("installer", "gist.ini"), "[GIST]" & vbCrLf & "gTipoGist=zz" & vbCrLf)
-        Assert.Equal(1, run.Run("Return", run.SettingsFile, "/STARTER:SETUP,P1,S1"))
+        run.WriteFile(Path.Combine("installer", "gist.ini"), "[GIST]" & vbLf & "gTipoGist=zz" & vbLf)
+        Assert.Equal(1, run.Run({Starter}, String.Empty))
         Assert.Contains("message: gTipoGist sconosciuto: zz", run.Log)
         Assert.False(File.Exists(Path.Combine(run.Sample, "temp", "gistaller.lock")))
         Assert.False(File.Exists(Path.Combine(run.Sample, "installer", "gisboot.ini")))
@@ -65,8 +67,9 @@ Public Class StartTests
         Using acuthin As Process = Process.Start(fake, "60")
             Try
                 Dim run As New GistallerRun()
-                Assert.Equal(1, run.Run("Tab Return", run.SettingsFile, "/STARTER:SETUP,P1,S1"))
-                Assert.Contains("message: E' in esecuzione AcuThin.", run.Log)
+                ' Yes asks again while acuthin runs; No ends the run
+                Assert.Equal(1, run.Run({Starter}, "GetActiveInstanceCount acuthin", "key Return", "key Tab", "key Return"))
+                Assert.Matches("t_serviceon: True[\s\S]*t_serviceon: True[\s\S]*message: E' in esecuzione AcuThin\.", run.Log)
             Finally
                 acuthin.Kill()
             End Try
