@@ -11,9 +11,14 @@ Imports Xunit
 Friend Class GistallerRun
 
     ''' <summary>Esci, then Yes in its confirmation.</summary>
-    Public Shared ReadOnly EsciYes As String() = {"key alt+e", "key Tab", "key Return"}
+    Public Shared ReadOnly EsciYes As String() = {Click("&Esci"), "key Tab", "key Return"}
     ''' <summary>The user-cancel code 2147483583 as the process ends with it (its low byte).</summary>
     Public Const UserCancelCode As Integer = 191
+
+    ''' <summary>The step that clicks the button whose text is p_text.</summary>
+    Public Shared Function Click(ByVal p_text As String) As String
+        Return "search --name ^" & p_text & "$ mousemove --window %1 10 10 click 1"
+    End Function
 
     Public ReadOnly Sample As String
     ''' <summary>The settings file that GISTALLERSYS names; Nothing leaves the variable unset.</summary>
