@@ -430,7 +430,6 @@ Partial Module FormHelper
                     t_productPack.IsSelectedManual = t_productPack.IsSelectedAutoConfigure
                     t_itemsel.Checked = t_productPack.IsSelectedAutoConfigure
                     p_event.NewValue = p_event.CurrentValue
-                    gv_frmSelector.lvw_Products.Items(p_event.Index) = t_itemsel
                     Logging.Writelog(Boolean.FalseString) : Logging.PopLog() : Return False
                 Else
                     Logging.Writelog(Boolean.TrueString) : Logging.PopLog() : Return True
@@ -461,7 +460,6 @@ Partial Module FormHelper
                     t_productPack.IsSelectedManual = t_productPack.IsSelectedAutoConfigure
                     t_itemsel.Checked = t_productPack.IsSelectedAutoConfigure
                     p_event.NewValue = p_event.CurrentValue
-                    gv_frmSelector.lvw_Products.Items(p_event.Index) = t_itemsel
                     Logging.Writelog(Boolean.FalseString) : Logging.PopLog() : Return False
                 End If
 
@@ -477,7 +475,6 @@ Partial Module FormHelper
                     t_productPack.IsSelectedManual = t_productPack.IsSelectedAutoConfigure
                     t_itemsel.Checked = True
                     p_event.NewValue = CheckState.Checked
-                    gv_frmSelector.lvw_Products.Items(p_event.Index) = t_itemsel
                     Logging.Writelog(Boolean.FalseString) : Logging.PopLog() : Return False
                 End If
 
@@ -538,7 +535,6 @@ Partial Module FormHelper
                                             t_productPack.IsSelectedManual = t_productPack.IsSelectedAutoConfigure
                                             t_itemsel.Checked = t_productPack.IsSelectedAutoConfigure
                                             p_event.NewValue = p_event.CurrentValue
-                                            gv_frmSelector.lvw_Products.Items(p_event.Index) = t_itemsel
                                             Logging.Writelog(Boolean.FalseString) : Logging.PopLog() : Return False
                                         End If
                                     End If
@@ -563,14 +559,12 @@ Partial Module FormHelper
                                                 t_productPack.IsSelectedManual = t_productPack.IsSelectedAutoConfigure
                                                 t_itemsel.Checked = t_productPack.IsSelectedAutoConfigure
                                                 p_event.NewValue = p_event.CurrentValue
-                                                gv_frmSelector.lvw_Products.Items(p_event.Index) = t_itemsel
                                                 Logging.Writelog(Boolean.FalseString) : Logging.PopLog() : Return False
                                             Else
                                                 If Not DoCpn() Then
                                                     t_productPack.IsSelectedManual = t_productPack.IsSelectedAutoConfigure
                                                     t_itemsel.Checked = t_productPack.IsSelectedAutoConfigure
                                                     p_event.NewValue = p_event.CurrentValue
-                                                    gv_frmSelector.lvw_Products.Items(p_event.Index) = t_itemsel
                                                     Logging.Writelog(Boolean.FalseString) : Logging.PopLog() : Return False
                                                 End If
                                             End If
@@ -582,14 +576,12 @@ Partial Module FormHelper
                                                 t_productPack.IsSelectedManual = t_productPack.IsSelectedAutoConfigure
                                                 t_itemsel.Checked = t_productPack.IsSelectedAutoConfigure
                                                 p_event.NewValue = p_event.CurrentValue
-                                                gv_frmSelector.lvw_Products.Items(p_event.Index) = t_itemsel
                                                 Logging.Writelog(Boolean.FalseString) : Logging.PopLog() : Return False
                                             Else
                                                 If Not DoCpn() Then
                                                     t_productPack.IsSelectedManual = t_productPack.IsSelectedAutoConfigure
                                                     t_itemsel.Checked = t_productPack.IsSelectedAutoConfigure
                                                     p_event.NewValue = p_event.CurrentValue
-                                                    gv_frmSelector.lvw_Products.Items(p_event.Index) = t_itemsel
                                                     Logging.Writelog(Boolean.FalseString) : Logging.PopLog() : Return False
 
                                                 End If
@@ -604,7 +596,6 @@ Partial Module FormHelper
                                     t_productPack.IsSelectedManual = t_productPack.IsSelectedAutoConfigure
                                     t_itemsel.Checked = t_productPack.IsSelectedAutoConfigure
                                     p_event.NewValue = p_event.CurrentValue
-                                    gv_frmSelector.lvw_Products.Items(p_event.Index) = t_itemsel
                                     Logging.Writelog(Boolean.FalseString) : Logging.PopLog() : Return False
                                 End If
                             End If

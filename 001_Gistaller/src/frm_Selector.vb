@@ -32,6 +32,10 @@ Public Class frm_Selector
   ''' A new instance is created on every network browse.
   ''' </summary>
   Private m_ServerListForm As frm_ServerList
+  ''' <summary>
+  ''' The last check change that lvw_Products_ItemCheck judged; its NewValue is what the item keeps.
+  ''' </summary>
+  Private m_LastItemCheck As ItemCheckEventArgs
 
 #End Region
 
@@ -282,6 +286,21 @@ Public Class frm_Selector
   End Sub
 
   ''' <summary>
+  ''' Under Mono a NewValue changed in ItemCheck is not applied: the item takes the judged value
+  ''' here, once the change is done.
+  ''' </summary>
+  Private Sub lvw_Products_ItemChecked(ByVal sender As Object, ByVal e As ItemCheckedEventArgs) Handles lvw_Products.ItemChecked
+    If m_ignore_LVIEWevents OrElse m_LastItemCheck Is Nothing OrElse m_LastItemCheck.Index <> e.Item.Index Then Exit Sub
+    Dim judged As Boolean = (m_LastItemCheck.NewValue = CheckState.Checked)
+    m_LastItemCheck = Nothing
+    If e.Item.Checked <> judged Then
+      m_ignore_LVIEWevents = True
+      e.Item.Checked = judged
+      m_ignore_LVIEWevents = False
+    End If
+  End Sub
+
+  ''' <summary>
   ''' Evento on CHECK in Product ListView
   ''' </summary>
   ''' <param name="sender"></param>
@@ -320,6 +339,7 @@ Public Class frm_Selector
       End If
 
       Logging.WriteLog("lvw_Products_ItemCheck, proceed...")
+      m_LastItemCheck = e
       m_ignore_LVIEWevents = True    ' disable LV handling while managing single treeview node selection
 
       ' The return value only chooses the log line. The check itself is already decided through

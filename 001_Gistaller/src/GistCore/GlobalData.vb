@@ -227,6 +227,7 @@ Namespace Global.GistCore
             UIforms.InputState = e__InputState.NoANYselection
             ActiveGIS.TerminalServiceType = e__TerminalServices.None
             ActiveGIS.GisLayout = e__GisLayout.Undef
+            ActiveGIS.InfoSiglaToInstall.Nome = String.Empty
             Ini.GISacuini.AcuHost = "LOCALHOST"
         End Sub
 
