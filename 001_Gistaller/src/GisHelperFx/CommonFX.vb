@@ -37,9 +37,9 @@ Namespace Global.GisHelperFx
             Throw New NotImplementedException("issue 5: Installation")
         End Function
 
-        ''' <summary>The default folder of a new local sigla.</summary>
+        ''' <summary>The default folder of a new local sigla: "nuova" among the local sigle of the GiDesk folder.</summary>
         Public Function Fx_ComposeAPdir(ByVal p_GlobalData As GlobalData) As String
-            Throw New NotImplementedException("issue 5: Installation")
+            Return IO.Path.Combine(p_GlobalData.Paths.GiDesk_P.GiDeskDir, "sigle", "nuova")
         End Function
 
     End Module
