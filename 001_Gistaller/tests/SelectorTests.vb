@@ -9,7 +9,7 @@ Public Class SelectorTests
 
     Private Const Starter As String = "/STARTER:SETUP,P1,S1"
     Private Const AppliPacks As String = "[GisCont]" & vbLf & "BundleDesc=GIS Contabilita" & vbLf & "SubProdotto=GISCONT" & vbLf &
-                                         "DllModule=GistAppli" & vbLf & "V_product=2021.02.1" & vbLf & "V_Minime=[2021.01]" & vbLf
+                                         "DllModule=GistAppli" & vbLf & "V_product=2021.02.1.0" & vbLf & "V_Minime=[2021.01.0.0]" & vbLf
 
     <Fact>
     Public Sub StartUp_ReachesTheSelectorOfTheLocalWizard()
@@ -17,7 +17,7 @@ Public Class SelectorTests
         Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", GistallerRun.EsciYes))
         Dim log As String = run.Log
         For Each stage As String In {"wizard_trying: TryBestUIWizard_MUI()", "wizard_trying: TryBestUIWizard_LocalOnly()",
-                                     "default: assume wizard as localOnly", "pack: $AA_installatore_|GiDesk|2021.04.1",
+                                     "default: assume wizard as localOnly", "pack: $AA_installatore_|GiDesk|2021.04.1.0",
                                      "p_packname: GiDesk", "(GoGist).Starting_WizardLocalOnly", "treeAdd: DEMO", "YES, add item"}
             Assert.Contains(stage, log)
         Next

@@ -7,14 +7,13 @@ Public Class VersionTests
 
     <Fact>
     Public Sub String2Ver_ReadsPackAndMinimumVersions_AndVer2StringWritesThePackForm()
-        Dim v As s__Version = CommonFX.CFX_String2Ver("2021.04.1")
-        Assert.Equal({2021, 4, 1, 0}, {v.Major, v.Minor, v.BuildNumber, v.Revision})
+        Dim v As s__Version = CommonFX.CFX_String2Ver("2021.04.1.7")
+        Assert.Equal({2021, 4, 1, 7}, {v.Major, v.Minor, v.BuildNumber, v.Revision})
         v = CommonFX.CFX_String2Ver("[03.50]")
         Assert.Equal({3, 50, 0, 0}, {v.Major, v.Minor, v.BuildNumber, v.Revision})
         v = CommonFX.CFX_String2Ver("x.2.3.4.5")
         Assert.Equal({0, 2, 3, 4}, {v.Major, v.Minor, v.BuildNumber, v.Revision})
-        Assert.Equal("2021.04.1", CommonFX.CFX_Ver2String(CommonFX.CFX_String2Ver("2021.04.1")))
-        Assert.Equal("2021.04.1.7", CommonFX.CFX_Ver2String(CommonFX.CFX_String2Ver("2021.4.1.7")))
+        Assert.Equal("2021.04.1.0", CommonFX.CFX_Ver2String(CommonFX.CFX_String2Ver("2021.4.1")))
     End Sub
 
 End Class

@@ -6,7 +6,7 @@ Namespace Global.GisHelperFx
     Public Module CommonFX
 
         ''' <summary>
-        ''' A version text ("2021.04.1", "[03.50]") as its four numbers; a missing or non-numeric
+        ''' A version text ("2021.04.1.0", "[2021.01.0.0]") as its four numbers; a missing or non-numeric
         ''' part is 0.
         ''' </summary>
         Public Function CFX_String2Ver(ByVal p_version As String) As s__Version
@@ -18,11 +18,9 @@ Namespace Global.GisHelperFx
             Return New s__Version With {.Major = parts(0), .Minor = parts(1), .BuildNumber = parts(2), .Revision = parts(3)}
         End Function
 
-        ''' <summary>A version as the packs write it: "2021.04.1", with the revision only when it is set.</summary>
+        ''' <summary>A version as the packs write it, in four parts: "2021.04.1.0".</summary>
         Public Function CFX_Ver2String(ByVal p_version As s__Version) As String
-            Dim text As String = p_version.Major.ToString() & "." & p_version.Minor.ToString("00") & "." & p_version.BuildNumber.ToString()
-            If p_version.Revision <> 0 Then text &= "." & p_version.Revision.ToString()
-            Return text
+            Return p_version.Major.ToString() & "." & p_version.Minor.ToString("00") & "." & p_version.BuildNumber.ToString() & "." & p_version.Revision.ToString()
         End Function
 
         Public Function CFX_String2PaddedString(ByVal p_version As String) As String
