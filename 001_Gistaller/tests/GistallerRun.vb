@@ -17,8 +17,26 @@ Friend Class GistallerRun
 
     ''' <summary>The step that clicks the button whose text is p_text.</summary>
     Public Shared Function Click(ByVal p_text As String) As String
-        Return "search --name ^" & p_text & "$ mousemove --window %1 10 10 click 1"
+        Return "search --onlyvisible --name ^" & p_text & "$ mousemove --window %1 10 10 click 1"
     End Function
+
+    ''' <summary>Runs p_action in this process while a background thread answers each box with Return.</summary>
+    Public Shared Sub AnsweringBoxes(ByVal p_action As Action)
+        Dim running As Boolean = True
+        Dim presser As New Thread(Sub()
+                                      While running
+                                          Thread.Sleep(400)
+                                          Process.Start("xdotool", "key Return").WaitForExit()
+                                      End While
+                                  End Sub)
+        presser.Start()
+        Try
+            p_action()
+        Finally
+            running = False
+            presser.Join()
+        End Try
+    End Sub
 
     Public ReadOnly Sample As String
     ''' <summary>The settings file that GISTALLERSYS names; Nothing leaves the variable unset.</summary>

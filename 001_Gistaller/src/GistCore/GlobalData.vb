@@ -122,8 +122,11 @@ Namespace Global.GistCore
         End Class
 
         Public Class ProductData
-            ''' <summary>Pack key to s__ProductPacking.</summary>
-            Public ProductPacks As New Hashtable
+            ''' <summary>
+            ''' Pack key to s__ProductPacking, in key order: the installer's packs ("$AA_installatore_")
+            ''' come first, as the package list needs.
+            ''' </summary>
+            Public ProductPacks As New SortedList(StringComparer.Ordinal)
             Public InstallerPacks As New Hashtable
             ''' <summary>The text the product combo shows to s__InfoProdotto.</summary>
             Public ElencoProdotti As New Dictionary(Of String, s__InfoProdotto)

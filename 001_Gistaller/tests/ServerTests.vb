@@ -1,0 +1,104 @@
+Imports System.IO
+Imports Xunit
+
+''' <summary>Issue 4's jobs: the server, its sigle, the package list and the patch on connect.</summary>
+Public Class ServerTests
+
+    Private Const Starter As String = "/STARTER:SETUP,P1,S1"
+    Private Const ServerCombo As String = "search --onlyvisible --name ^vm$ mousemove --window %1 20 8 click 1"
+    Private Const Seleziona As String = "search --onlyvisible --name ^&Seleziona$ mousemove --window %1 10 10 click 1"
+
+    ''' <summary>A sample run with the gisenv installer (no wizard: the server is free to choose).</summary>
+    Private Shared Function NoWizardRun() As GistallerRun
+        Dim run As New GistallerRun()
+        run.WriteFile(Path.Combine("installer", "gist.ini"), "[GIST]" & vbLf & "gTipoGist=bc" & vbLf)
+        Return run
+    End Function
+
+    Private Shared Function Steps(ByVal ParamArray p_steps As String()) As String()
+        Dim all As New List(Of String)(p_steps)
+        all.AddRange(GistallerRun.EsciYes)
+        Return all.ToArray()
+    End Function
+
+    <Fact>
+    Public Sub Seleziona_ListsTheServersSigle_AndTheNextRunOffersTheServer()
+        Dim run As GistallerRun = NoWizardRun()
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", Steps(ServerCombo, "key ctrl+a", "type SRV1", Seleziona)))
+        Assert.Matches("server selezionato: SRV1[\s\S]*treeAdd: ALFA[\s\S]*treeAdd: BETA", run.Log)
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", GistallerRun.EsciYes))
+        Assert.Contains("servername: SRV1", run.Log)
+    End Sub
+
+    <Fact>
+    Public Sub NetworkBrowse_AsksForAnEmptyField_AndThePickedAddressIsTheServer()
+        Dim run As GistallerRun = NoWizardRun()
+        Dim list As String = "search --onlyvisible --name ^Selezionare mousemove --window %1 "
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK",
+            Steps("search --onlyvisible --name ^GIS$ mousemove --window %1 535 35 click 1", list & "282 309 click 1", "key Return",
+                  list & "60 40 click 1", list & "282 339 click 1", Seleziona)))
+        Assert.Matches("GetPCList: 1[\s\S]*server selezionato: 127\.0\.0\.2[\s\S]*treeAdd: ALFA", run.Log)
+    End Sub
+
+    <Fact>
+    Public Sub PickingASigla_ChecksThePacksThatNeedInstalling()
+        Dim run As GistallerRun = NoWizardRun()
+        Dim tree As String = "search --onlyvisible --name ^GIS$ mousemove --window %1 72 "
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK",
+            Steps(ServerCombo, "key ctrl+a", "type SRV1", Seleziona, tree & "100 click 1", tree & "116 click 1")))
+        Assert.Matches("t_name: ALFA[\s\S]*SI, add checked[\s\S]*t_name: BETA[\s\S]*NO, add checked", run.Log)
+    End Sub
+
+    <Fact>
+    Public Sub ALocalSiglaWithoutItsRoot_IsShownNotAccessible()
+        Dim run As New GistallerRun()
+        run.WriteFile(Path.Combine("cobol", "900", "bin", "wrun32.alc"), String.Empty)
+        run.WriteFile(Path.Combine("installer", "gistlproappli.ini"), "[GisCont]" & vbLf & "SubProdotto=GISCONT" & vbLf & "DllModule=GistAppli" & vbLf & "V_product=2021.02.1.0" & vbLf)
+        run.WriteFile(Path.Combine("installer", "GistSettings.ini"), "[MultInstaller]" & vbLf & "IsOn=1" & vbLf & "Sigla=DEMO" & vbLf)
+        run.WriteFile(Path.Combine("installer", "elencoprodotti.ini"), "[GisCont]" & vbLf & "NomeInterno=GISCONT" & vbLf)
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", GistallerRun.EsciYes))
+        Assert.Matches("treeAdd: GAMMA[\s\S]*non accessibile", run.Log)
+        Assert.DoesNotMatch("treeAdd: DEMO[^\n]*\n[\s\S]{0,600}non accessibile[\s\S]*treeAdd: GAMMA", run.Log)
+    End Sub
+
+    <Fact>
+    Public Sub ChangingTheDefaultOfAnInstallerPack_AsksFirst_ThenTheChallengeEndsAtTheThirdWrongCode()
+        Dim run As New GistallerRun()
+        Dim tree As String = "search --onlyvisible --name ^GIS$ mousemove --window %1 "
+        Assert.Equal(1, run.Run({Starter}, "while not oK",
+            tree & "72 100 click 1", tree & "259 102 click 1", "key Return",
+            tree & "259 102 click 1", "key Tab", "key Return",
+            "type 1", "key alt+c", "sleep 2", "key ctrl+a", "type 1", "key alt+c", "sleep 2", "key ctrl+a", "type 1", "key alt+c", "sleep 4", "key Return"))
+        Assert.Matches("p_event.NewValue[.:\s]+Unchecked[\s\S]*Selection UNchanged[\s\S]*p_event.NewValue[.:\s]+Unchecked[\s\S]*user message: Troppi tentativi\.", run.Log)
+    End Sub
+
+    <Fact>
+    Public Sub ServerPatch_IsAppliedOnConnect_AndItsRestartFlagEndsTheRun()
+        Dim run As GistallerRun = NoWizardRun()
+        Dim server As String = Path.Combine(run.Sample, "servers", "SRV1")
+        Directory.CreateDirectory(Path.Combine(server, "patch1"))
+        File.WriteAllText(Path.Combine(server, "patch1", "fix.txt"), "patched")
+        File.WriteAllText(Path.Combine(server, "patch.ini"), "[Patch]" & vbLf & "Pack=patch1" & vbLf & "GistallerNeedsToRestart=1" & vbLf)
+        ' code Integer.MaxValue, seen as its low byte
+        Assert.Equal(255, run.Run({Starter}, "while not oK", ServerCombo, "key ctrl+a", "type SRV1", Seleziona, "sleep 2", "key Return"))
+        Assert.True(File.Exists(Path.Combine(server, "giserver", "fix.txt")))
+        Assert.True(File.Exists(Path.Combine(server, "patch.done")))
+        Assert.Contains("user message: Ora l'installatore si riavvierà automaticamente.", run.Log)
+    End Sub
+
+    <Fact>
+    Public Sub ServerPatch_ThatFailsResetsTheSelection_ARebootFlagEndsTheRun()
+        Dim run As GistallerRun = NoWizardRun()
+        Dim patchIni As String = Path.Combine(run.Sample, "servers", "SRV1", "patch.ini")
+        File.WriteAllText(patchIni, "[Patch]" & vbLf & "Pack=missing" & vbLf)
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", Steps(ServerCombo, "key ctrl+a", "type SRV1", Seleziona)))
+        Assert.Matches("CheckAndExecuteServerPatching: \S+missing\s+\S+\s+False", run.Log)
+        Assert.True(File.Exists(patchIni))
+
+        Directory.CreateDirectory(Path.Combine(run.Sample, "servers", "SRV1", "missing"))
+        File.WriteAllText(patchIni, "[Patch]" & vbLf & "Pack=missing" & vbLf & "OSserverNeedsToReboot=1" & vbLf)
+        Assert.Equal(0, run.Run({Starter}, "while not oK", ServerCombo, "key ctrl+a", "type SRV1", Seleziona, "sleep 2", "key Return"))
+        Assert.Contains("user message: E' necessario riavviare il server di GIS e rieseguire l'installatore", run.Log)
+    End Sub
+
+End Class
