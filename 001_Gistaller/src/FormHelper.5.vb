@@ -28,6 +28,7 @@ Partial Module FormHelper
             Logging.Writelog("t_req.xBias:" & t_req.xBias.ToString)
             Logging.Writelog("t_req.yBias:" & t_req.yBias.ToString)
             t_req.ShowDialog()
+            t_req.Dispose() ' Disposed here: under Mono a dialog left to the finalizer ends the process.
             ' Returns True whatever the dialog result.
             Return True
         Catch ex As Exception

@@ -680,6 +680,7 @@ Partial Friend Module FormHelper
                 .ShowDialog()
                 ' ShowDialog does not dispose the form, so it is closed explicitly afterwards.
                 .Close()
+                .Dispose() ' Disposed here: under Mono a dialog left to the finalizer ends the process.
             End With
 
             Logging.Writelog(Boolean.TrueString)

@@ -1046,6 +1046,7 @@ Module Initialize
             Dim frm As New frm_COBOLselector
             frm.TopLevel = True
             frm.ShowDialog()
+            frm.Dispose() ' Disposed here: under Mono a dialog left to the finalizer ends the process.
             '
             Logging.Writelog(Boolean.TrueString)
             Logging.PopLog()

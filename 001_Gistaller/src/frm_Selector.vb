@@ -516,6 +516,7 @@ Public Class frm_Selector
         .TopMost = True
 
         .ShowDialog()       ' PUSH
+        .Dispose() ' Disposed here: under Mono a dialog left to the finalizer ends the process.
       End With
 
       System.Windows.Forms.Application.DoEvents()
@@ -734,6 +735,7 @@ Public Class frm_Selector
         .Activate()
         .ShowDialog()
         .Close()
+        .Dispose() ' Disposed here: under Mono a dialog left to the finalizer ends the process.
       End With
 
       ' ripristino la control box --------------------------------------------------------------------------------

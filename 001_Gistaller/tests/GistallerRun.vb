@@ -20,13 +20,13 @@ Friend Class GistallerRun
         Return "search --onlyvisible --name ^" & p_text & "$ mousemove --window %1 10 10 click 1"
     End Function
 
-    ''' <summary>Runs p_action in this process while a background thread answers each box with Return.</summary>
+    ''' <summary>Runs p_action in this process while a background thread answers each box with its OK.</summary>
     Public Shared Sub AnsweringBoxes(ByVal p_action As Action)
         Dim running As Boolean = True
         Dim presser As New Thread(Sub()
                                       While running
                                           Thread.Sleep(400)
-                                          Process.Start("xdotool", "key Return").WaitForExit()
+                                          Process.Start("xdotool", Click("OK")).WaitForExit()
                                       End While
                                   End Sub)
         presser.Start()

@@ -23,16 +23,38 @@ Namespace Global.GisHelperFx
             Return p_version.Major.ToString() & "." & p_version.Minor.ToString("00") & "." & p_version.BuildNumber.ToString() & "." & p_version.Revision.ToString()
         End Function
 
+        ''' <summary>A version text that sorts as text: each of its four parts padded to six digits.</summary>
         Public Function CFX_String2PaddedString(ByVal p_version As String) As String
-            Throw New NotImplementedException("issue 5: Installation")
+            Dim v As s__Version = CFX_String2Ver(p_version)
+            Return v.Major.ToString("000000") & "." & v.Minor.ToString("000000") & "." & v.BuildNumber.ToString("000000") & "." & v.Revision.ToString("000000")
         End Function
 
+        ''' <summary>
+        ''' Lets the local users group write in the folder (and what it holds, when p_recursive).
+        ''' This OS has no ACLs: the group gets the rights through the file mode (rwxrwxr-x).
+        ''' </summary>
         Public Function CFX_SetUserGroupRights(ByVal p_folder As String, ByVal p_recursive As Boolean) As Boolean
-            Throw New NotImplementedException("issue 5: Installation")
+            Return SetMode(p_folder, p_recursive, &O775)
         End Function
 
+        ''' <summary>Keeps writing to the folder's owner, the administrator (rwxr-xr-x), as CFX_SetUserGroupRights does.</summary>
         Public Function CFX_SetAdminGroupRights(ByVal p_folder As String, ByVal p_recursive As Boolean) As Boolean
-            Throw New NotImplementedException("issue 5: Installation")
+            Return SetMode(p_folder, p_recursive, &O755)
+        End Function
+
+        <Runtime.InteropServices.DllImport("libc", SetLastError:=True)>
+        Private Function chmod(ByVal p_path As String, ByVal p_mode As UInteger) As Integer
+        End Function
+
+        Private Function SetMode(ByVal p_folder As String, ByVal p_recursive As Boolean, ByVal p_mode As UInteger) As Boolean
+            Dim ok As Boolean = chmod(p_folder, p_mode) = 0
+            If p_recursive Then
+                For Each entry As String In IO.Directory.GetFileSystemEntries(p_folder, "*", IO.SearchOption.AllDirectories)
+                    ok = ok And chmod(entry, p_mode) = 0
+                Next
+            End If
+            Logging.Writelog("rights " & Convert.ToString(p_mode, 8) & " on " & p_folder & ": " & ok.ToString)
+            Return ok
         End Function
 
         ''' <summary>The default folder of a new local sigla: "nuova" among the local sigle of the GiDesk folder.</summary>

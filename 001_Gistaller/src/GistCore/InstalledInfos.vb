@@ -58,6 +58,64 @@ Namespace Global.GistCore
             Return result
         End Function
 
+        ''' <summary>Whether the chosen server is this PC: the local installer, or this PC's name.</summary>
+        Friend Function IsThisPC(ByVal p_GlobalData As GlobalData) As Boolean
+            Return p_GlobalData.Modes.UseLocalInstaller OrElse String.Equals(p_GlobalData.UIforms.NomeIpServer, Environment.MachineName, StringComparison.OrdinalIgnoreCase)
+        End Function
+
+        ''' <summary>
+        ''' The root folder of the sigla to install: the local folder chosen for a local sigla, else
+        ''' its root on the server (relative roots from the server's folder; a new sigla under the
+        ''' server's GisAppliRootPath).
+        ''' </summary>
+        Friend Function SiglaRoot(ByVal p_GlobalData As GlobalData) As String
+            With p_GlobalData
+                If IsThisPC(p_GlobalData) Then
+                    If .Paths.gisrootLocalpath <> String.Empty Then Return .Paths.gisrootLocalpath
+                    Return .ActiveGIS.InfoSiglaToInstall.RootPath
+                End If
+                Dim server As String = RemoteExecute.ServerFolder(p_GlobalData, .UIforms.NomeIpServer)
+                Dim root As String = .ActiveGIS.InfoSiglaToInstall.RootPath
+                If String.IsNullOrEmpty(root) Then root = Path.Combine(.Ini.gisrootini.GisAppliRootPath, .ActiveGIS.InfoSiglaToInstall.Nome)
+                Return Path.GetFullPath(Path.Combine(server, root))
+            End With
+        End Function
+
+        ''' <summary>
+        ''' Records the GiDesk version installed on the sigla, where the sigle tree reads it: the
+        ''' installations of this PC, or the sigla's info file and list on its server.
+        ''' </summary>
+        Friend Sub RecordSigla(ByVal p_GlobalData As GlobalData, ByVal p_root As String, ByVal p_version As String)
+            Dim sigla As String = p_GlobalData.ActiveGIS.InfoSiglaToInstall.Nome
+            If IsThisPC(p_GlobalData) Then
+                Dim tf As New GisIniFile.GetPut With {.FileName = InstallationsList(p_GlobalData), .SectionName = sigla, .EntryName = "GisRootPath"}
+                tf.PutValue(p_root)
+                tf.EntryName = "GiDeskVersion"
+                tf.PutValue(p_version)
+                Return
+            End If
+            Dim server As String = RemoteExecute.ServerFolder(p_GlobalData, p_GlobalData.UIforms.NomeIpServer)
+            File.WriteAllLines(Path.Combine(server, sigla & "_" & p_GlobalData.Product.InfoProdottoAttivo.NomeInterno & ".ini"),
+                               {"SiglaNome=" & sigla, "SiglaVinstallata=" & p_version, "SiglaRadice=" & p_root})
+            Dim sigList As String = Path.Combine(server, "siglist.txt")
+            If Array.IndexOf(File.ReadAllLines(sigList), sigla) < 0 Then File.AppendAllLines(sigList, {sigla})
+        End Sub
+
+        ''' <summary>Records the pack installed on the sigla in the pack list of its server (or of this PC).</summary>
+        Friend Sub RecordPack(ByVal p_GlobalData As GlobalData, ByVal p_pack As s__ProductPacking)
+            Dim list As String = Path.Combine(If(IsThisPC(p_GlobalData), p_GlobalData.Paths.GiDesk_P.GiDeskDir,
+                                                 RemoteExecute.ServerFolder(p_GlobalData, p_GlobalData.UIforms.NomeIpServer)), "gistlproserver.ini")
+            Dim tf As New GisIniFile.GetPut With {.FileName = list, .SectionName = p_GlobalData.ActiveGIS.InfoSiglaToInstall.Nome & "_" & p_pack.Name}
+            For Each entry As KeyValuePair(Of String, String) In {
+                    New KeyValuePair(Of String, String)("Name", p_pack.Name), New KeyValuePair(Of String, String)("BundleDesc", p_pack.BundleDesc),
+                    New KeyValuePair(Of String, String)("SubProdotto", p_pack.SubProdotto), New KeyValuePair(Of String, String)("DllModule", p_pack.DllModule),
+                    New KeyValuePair(Of String, String)("V_product", p_pack.V_product), New KeyValuePair(Of String, String)("V_Minime", p_pack.V_Minime),
+                    New KeyValuePair(Of String, String)("GiornoPack", p_pack.GiornoPack_s)}
+                tf.EntryName = entry.Key
+                tf.PutValue(entry.Value)
+            Next
+        End Sub
+
         Private Function InstallationsList(ByVal p_GlobalData As GlobalData) As String
             Return Path.Combine(p_GlobalData.Paths.GiDesk_P.GiDeskDir, "installazioni.ini")
         End Function

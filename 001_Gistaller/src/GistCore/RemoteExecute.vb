@@ -34,7 +34,7 @@ Namespace Global.GistCore
             Dim infoDir As String = p_GlobalData.Paths.GisTmpInfoserverDir
             Directory.CreateDirectory(infoDir)
             Logging.Writelog("Get_ExistDirInstalledSigInfo: " & p_GlobalData.UIforms.NomeIpServer & ", local: " & p_GlobalData.Modes.UseLocalInstaller.ToString)
-            If p_GlobalData.Modes.UseLocalInstaller OrElse String.Equals(p_GlobalData.UIforms.NomeIpServer, Environment.MachineName, StringComparison.OrdinalIgnoreCase) Then
+            If InstalledInfos.IsThisPC(p_GlobalData) Then
                 Dim sigle As New List(Of String)
                 For Each inst As GisTypeLib.Structures.s__Installation_SiglaIni In InstalledInfos.LocalInstallations(p_GlobalData)
                     sigle.Add(inst.Sigla)
@@ -63,9 +63,37 @@ Namespace Global.GistCore
             If File.Exists(p_from) Then File.Copy(p_from, p_to, True)
         End Sub
 
+        Private Const c_InstallerLock As String = "gistaller.lck"
+
+        ''' <summary>
+        ''' Whether the sigla's data are free: the users working on it leave a .lck file in its root.
+        ''' While there are some, the user may retry or give up (False); once there are none the
+        ''' installer leaves its own lock there, so that nobody enters during the installation.
+        ''' </summary>
         Public Function GistUserLocks_GetSet(ByVal p_GlobalData As GlobalData) As Boolean
-            Throw New NotImplementedException("issue 5: Installation")
+            Dim root As String = InstalledInfos.SiglaRoot(p_GlobalData)
+            Directory.CreateDirectory(root)
+            Do
+                Dim users As New List(Of String)
+                For Each lockFile As String In Directory.GetFiles(root, "*.lck")
+                    If Path.GetFileName(lockFile) <> c_InstallerLock Then users.Add(Path.GetFileNameWithoutExtension(lockFile))
+                Next
+                Logging.Writelog("GistUserLocks_GetSet " & root & ": " & String.Join(", ", users))
+                If users.Count = 0 Then Exit Do
+                If MsgBox("Utenti collegati alla sigla " & p_GlobalData.ActiveGIS.InfoSiglaToInstall.Nome & ": " & String.Join(", ", users) &
+                          ControlChars.CrLf & "Attendere l'uscita degli utenti e riprovare ?", MsgBoxStyle.Exclamation + MsgBoxStyle.RetryCancel) = MsgBoxResult.Cancel Then
+                    Return False
+                End If
+            Loop
+            File.WriteAllText(Path.Combine(root, c_InstallerLock), Environment.MachineName)
+            Return True
         End Function
+
+        ''' <summary>Removes the installer's lock from the sigla's root.</summary>
+        Friend Sub ReleaseUserLocks(ByVal p_GlobalData As GlobalData)
+            Dim lockFile As String = Path.Combine(InstalledInfos.SiglaRoot(p_GlobalData), c_InstallerLock)
+            If File.Exists(lockFile) Then File.Delete(lockFile)
+        End Sub
 
     End Module
 

@@ -199,6 +199,11 @@ Namespace Global.GistCore
             p_Logger.WriteLine("Set_LastrunCOBOL: " & line & ", runtime: " & p_GlobalData.UpdatingCOBOL.AcuRunExePath)
         End Sub
 
+        ''' <summary>The folder of a pack's files in the installer folder.</summary>
+        Friend Function PackFolder(ByVal p_GlobalData As GlobalData, ByVal p_pack As s__ProductPacking) As String
+            Return Path.Combine(p_GlobalData.gv_GSYS.GetGistallerSysData.GISTALLERDIR, p_pack.DirProdotto)
+        End Function
+
         Private Function CobolLine(ByVal p_GlobalData As GlobalData, ByVal p_SetLine As String) As String
             If String.IsNullOrEmpty(p_SetLine) Then Return p_GlobalData.gv_GSYS.GetGistallerSysData.COBOL
             Return p_SetLine
@@ -290,16 +295,44 @@ Namespace Global.GistCore
             Return Path.Combine(p_GlobalData.gv_GSYS.GetGistallerSysData.GISTEMP, "pre_appli.ini")
         End Function
 
+        ''' <summary>
+        ''' For the multi-installer, keeps the chosen server in the settings file (AcuHostIPName), so
+        ''' that the next installers of the chain offer it.
+        ''' </summary>
         Public Function Update_GISTALLERSYS_MUI(ByVal p_GlobalData As GlobalData) As Boolean
-            Throw New NotImplementedException("issue 5: Installation")
+            If Not p_GlobalData.GistSettings.MultInstaller.IsOn Then Return True
+            Dim tf As New GisIniFile.GetPut With {.FileName = Environment.GetEnvironmentVariable("GISTALLERSYS"), .SectionName = c_SysSection, .EntryName = "AcuHostIPName"}
+            tf.PutValue(p_GlobalData.UIforms.NomeIpServer)
+            Logging.Writelog("Update_GISTALLERSYS_MUI: " & p_GlobalData.UIforms.NomeIpServer)
+            Return True
         End Function
 
+        ''' <summary>For the multi-installer, adds the product being installed to the chain's installed products.</summary>
         Public Function Update_GistSettingsMultiList(ByVal p_GlobalData As GlobalData) As Boolean
-            Throw New NotImplementedException("issue 5: Installation")
+            If Not p_GlobalData.GistSettings.MultInstaller.IsOn Then Return True
+            Dim setPath As String = Path.Combine(p_GlobalData.gv_GSYS.GetGistallerSysData.GISTALLERDIR, "GistSettings.ini")
+            Dim installed As New List(Of String)(IniValue(setPath, "MultInstaller", "Installed", String.Empty).Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries))
+            If Not installed.Contains(p_GlobalData.Product.InfoProdottoAttivo.NomeInterno) Then installed.Add(p_GlobalData.Product.InfoProdottoAttivo.NomeInterno)
+            Dim tf As New GisIniFile.GetPut With {.FileName = setPath, .SectionName = "MultInstaller", .EntryName = "Installed"}
+            tf.PutValue(String.Join(",", installed))
+            Return True
         End Function
 
+        ''' <summary>
+        ''' For the multi-installer, leaves in GistSettings.ini what the next installer of the chain
+        ''' starts from: not the first run, the sigla and the server of this one.
+        ''' </summary>
         Public Function Update_GistSettingsMultiIni(ByVal p_GlobalData As GlobalData) As Boolean
-            Throw New NotImplementedException("issue 5: Installation")
+            If Not p_GlobalData.GistSettings.MultInstaller.IsOn Then Return True
+            Dim tf As New GisIniFile.GetPut With {.FileName = Path.Combine(p_GlobalData.gv_GSYS.GetGistallerSysData.GISTALLERDIR, "GistSettings.ini"), .SectionName = "MultInstaller"}
+            tf.EntryName = "IsFirstRun"
+            tf.PutValue("0")
+            tf.EntryName = "Sigla"
+            tf.PutValue(p_GlobalData.ActiveGIS.InfoSiglaToInstall.Nome)
+            tf.EntryName = "NomeIpServer"
+            tf.PutValue(p_GlobalData.UIforms.NomeIpServer)
+            Logging.Writelog("Update_GistSettingsMultiIni: " & p_GlobalData.ActiveGIS.InfoSiglaToInstall.Nome & "@" & p_GlobalData.UIforms.NomeIpServer)
+            Return True
         End Function
 
     End Module

@@ -49,12 +49,21 @@ Namespace Global.GistCore
             If p_path <> String.Empty AndAlso File.Exists(p_path) Then File.Delete(p_path)
         End Sub
 
+        ''' <summary>
+        ''' Removes the lock file, so that the next installer of a chain can start; with p_flag the
+        ''' consumed gisboot.ini goes too. p_code is only logged.
+        ''' </summary>
         Public Function RemoveLockSetting(ByVal p_GlobalData As GlobalData, ByVal p_flag As Boolean, ByVal p_code As Integer) As Boolean
-            Throw New NotImplementedException("issue 5: Installation")
+            Logging.Writelog("RemoveLockSetting, code: " & p_code.ToString)
+            DeleteIfThere(p_GlobalData.Paths.Gistaller_P.gistlocker)
+            If p_flag Then DeleteIfThere(p_GlobalData.Paths.Gistaller_P.gistbootinipath)
+            Return Not File.Exists(p_GlobalData.Paths.Gistaller_P.gistlocker)
         End Function
 
+        ''' <summary>Copies GISTEMP beside itself (GISTEMP.backup), before a chained installer uses it.</summary>
         Public Function BackupGistallerTEMP(ByVal p_GlobalData As GlobalData) As Boolean
-            Throw New NotImplementedException("issue 5: Installation")
+            Dim temp As String = p_GlobalData.gv_GSYS.GetGistallerSysData.GISTEMP
+            Return Global.Gistaller.SupportFx.Fx_CopyDir(temp, temp & ".backup")
         End Function
 
     End Module
