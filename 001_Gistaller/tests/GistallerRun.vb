@@ -17,7 +17,12 @@ Friend Class GistallerRun
 
     ''' <summary>The step that clicks the button whose text is p_text.</summary>
     Public Shared Function Click(ByVal p_text As String) As String
-        Return "search --onlyvisible --name ^" & p_text & "$ mousemove --window %1 10 10 click 1"
+        Return "search --onlyvisible --name ^" & p_text.Replace(" ", ".") & "$ mousemove --window %1 10 10 click 1"
+    End Function
+
+    ''' <summary>The step that clicks the selector at (x, y) of its window, found through its Seleziona button.</summary>
+    Public Shared Function ClickSelector(ByVal p_x As Integer, ByVal p_y As Integer) As String
+        Return "search --onlyvisible --name ^&Seleziona$ mousemove --window %1 -- " & (p_x - 560).ToString & " " & (p_y - 15).ToString & " click 1"
     End Function
 
     ''' <summary>Runs p_action in this process while a background thread answers each box with its OK.</summary>

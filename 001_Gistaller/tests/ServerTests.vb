@@ -35,7 +35,7 @@ Public Class ServerTests
         Dim run As GistallerRun = NoWizardRun()
         Dim list As String = "search --onlyvisible --name ^Selezionare mousemove --window %1 "
         Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK",
-            Steps("search --onlyvisible --name ^GIS$ mousemove --window %1 535 35 click 1", list & "282 309 click 1", "key Return",
+            Steps(GistallerRun.ClickSelector(535, 35), list & "282 309 click 1", "key Return",
                   list & "60 40 click 1", list & "282 339 click 1", Seleziona)))
         Assert.Matches("GetPCList: 1[\s\S]*server selezionato: 127\.0\.0\.2[\s\S]*treeAdd: ALFA", run.Log)
     End Sub
@@ -43,9 +43,8 @@ Public Class ServerTests
     <Fact>
     Public Sub PickingASigla_ChecksThePacksThatNeedInstalling()
         Dim run As GistallerRun = NoWizardRun()
-        Dim tree As String = "search --onlyvisible --name ^GIS$ mousemove --window %1 72 "
         Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK",
-            Steps(ServerCombo, "key ctrl+a", "type SRV1", Seleziona, tree & "100 click 1", tree & "116 click 1")))
+            Steps(ServerCombo, "key ctrl+a", "type SRV1", Seleziona, GistallerRun.ClickSelector(72, 100), GistallerRun.ClickSelector(72, 116))))
         Assert.Matches("t_name: ALFA[\s\S]*SI, add checked[\s\S]*t_name: BETA[\s\S]*NO, add checked", run.Log)
     End Sub
 
@@ -64,12 +63,32 @@ Public Class ServerTests
     <Fact>
     Public Sub ChangingTheDefaultOfAnInstallerPack_AsksFirst_ThenTheChallengeEndsAtTheThirdWrongCode()
         Dim run As New GistallerRun()
-        Dim tree As String = "search --onlyvisible --name ^GIS$ mousemove --window %1 "
         Assert.Equal(1, run.Run({Starter}, "while not oK",
-            tree & "72 100 click 1", tree & "259 102 click 1", "key Return",
-            tree & "259 102 click 1", "key Tab", "key Return",
+            GistallerRun.ClickSelector(72, 100), GistallerRun.ClickSelector(259, 102), "key Return",
+            GistallerRun.ClickSelector(259, 102), "key Tab", "key Return",
             "type 1", "key alt+c", "sleep 2", "key ctrl+a", "type 1", "key alt+c", "sleep 2", "key ctrl+a", "type 1", "key alt+c", "sleep 4", "key Return"))
         Assert.Matches("p_event.NewValue[.:\s]+Unchecked[\s\S]*Selection UNchanged[\s\S]*p_event.NewValue[.:\s]+Unchecked[\s\S]*user message: Troppi tentativi\.", run.Log)
+    End Sub
+
+    <Fact>
+    Public Sub CreaNuovaSigla_OpensTheLocalOrTheRemoteDialog_AndIndietroGoesBack()
+        Dim forceNew As String() = {"key alt+o", "key Tab", "key Up", "key Tab Tab Tab", "key Return", "sleep 3",
+                                    GistallerRun.ClickSelector(72, 100),
+                                    GistallerRun.Click("&Installa >"), "sleep 2", "type NUOVA", "key alt+d"}
+        ' local installer: the new sigla's folder and name
+        Dim run As New GistallerRun()
+        Dim packs As String = Path.Combine(run.Sample, "installer", "gistlprobase.ini")
+        File.WriteAllText(packs, File.ReadAllText(packs).Replace("V_Minime=", "; V_Minime="))
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", Steps(forceNew)))
+        Assert.Matches("Interactive, siglanuova[\s\S]*txt_SiglaInstallazione_Validating[\s\S]*while not oK", run.Log)
+        Assert.Contains("(ENDassume).bShowMakeNewSig: True", run.Log)
+
+        ' on a server: server, port and name
+        run = NoWizardRun()
+        Dim remoteSteps As New List(Of String) From {ServerCombo, "key ctrl+a", "type SRV1", Seleziona}
+        remoteSteps.AddRange(forceNew)
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", Steps(remoteSteps.ToArray())))
+        Assert.Matches("server selezionato: SRV1[\s\S]*Interactive, siglanuova[\s\S]*txt_Sigla_Validating[\s\S]*while not oK", run.Log)
     End Sub
 
     <Fact>

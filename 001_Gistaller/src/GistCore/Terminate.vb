@@ -42,6 +42,10 @@ Namespace Global.GistCore
                 Logging.Writelog("AbEnd cleanup: " & ex.Message)
             End Try
             Logging.StopLog()
+            ' Under Mono an open dialog left to the finalizer at exit would end the process with another code.
+            For Each openForm As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                openForm.Dispose()
+            Next
             Environment.Exit(p_code)
         End Sub
 

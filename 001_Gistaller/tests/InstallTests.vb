@@ -1,0 +1,23 @@
+Imports System.IO
+Imports Xunit
+
+''' <summary>Issue 5's jobs: "Installa >" installs the chosen packs and records them.</summary>
+Public Class InstallTests
+
+    Private Const Starter As String = "/STARTER:SETUP,P1,S1"
+
+    <Fact>
+    Public Sub Installa_OnALocalSigla_InstallsAndRecordsTheVersion_TheNextRunHasNothingLeft()
+        Dim run As New GistallerRun()
+        Assert.Equal(0, run.Run({Starter}, "while not oK", GistallerRun.ClickSelector(72, 100), GistallerRun.Click("&Installa >")))
+        Assert.True(File.Exists(Path.Combine(run.Sample, "gidesk", "gidesk.txt")))
+        Assert.Contains("GiDeskVersion=2021.04.1.0", File.ReadAllText(Path.Combine(run.Sample, "gidesk", "installazioni.ini")))
+        Assert.Matches("ClientInstaller.RunInstall: GiDesk 2021.04.1.0[\s\S]*AbEnd, code: 0", run.Log)
+
+        Dim steps As New List(Of String) From {GistallerRun.ClickSelector(72, 100), GistallerRun.Click("&Installa >"), "key Return"}
+        steps.AddRange(GistallerRun.EsciYes)
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", steps.ToArray()))
+        Assert.Matches("t_name: DEMO[\s\S]*NO, add checked[\s\S]*CanStartInstaller\s+\S+\s+False", run.Log)
+    End Sub
+
+End Class
