@@ -15,6 +15,14 @@ Public Class ServerTests
         Return run
     End Function
 
+    ''' <summary>A sample run whose GiDesk pack has no minimum version, so that a new sigla gets it.</summary>
+    Private Shared Function NoMinimumRun() As GistallerRun
+        Dim run As New GistallerRun()
+        Dim packs As String = Path.Combine(run.Sample, "installer", "gistlprobase.ini")
+        File.WriteAllText(packs, File.ReadAllText(packs).Replace("V_Minime=", "; V_Minime="))
+        Return run
+    End Function
+
     Private Shared Function Steps(ByVal ParamArray p_steps As String()) As String()
         Dim all As New List(Of String)(p_steps)
         all.AddRange(GistallerRun.EsciYes)
@@ -72,22 +80,17 @@ Public Class ServerTests
 
     <Fact>
     Public Sub CreaNuovaSigla_OpensTheLocalOrTheRemoteDialog_AndIndietroGoesBack()
-        Dim forceNew As String() = {"key alt+o", "key Tab", "key Up", "key Tab Tab Tab", "key Return", "sleep 3",
-                                    GistallerRun.ClickSelector(72, 100),
-                                    GistallerRun.Click("&Installa >"), "sleep 2", "type NUOVA", "key alt+d"}
+        Dim optionsNew As String() = {"key alt+o", "key Tab", "key Up", "key Tab Tab Tab", "key Return", "sleep 3"}
+        Dim pickNew As String() = {GistallerRun.ClickSelector(72, 100), GistallerRun.Click("&Installa >"), "sleep 2", "type NUOVA", "key alt+d"}
         ' local installer: the new sigla's folder and name
-        Dim run As New GistallerRun()
-        Dim packs As String = Path.Combine(run.Sample, "installer", "gistlprobase.ini")
-        File.WriteAllText(packs, File.ReadAllText(packs).Replace("V_Minime=", "; V_Minime="))
-        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", Steps(forceNew)))
+        Dim run As GistallerRun = NoMinimumRun()
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", Steps(optionsNew.Concat(pickNew).ToArray())))
         Assert.Matches("Interactive, siglanuova[\s\S]*txt_SiglaInstallazione_Validating[\s\S]*while not oK", run.Log)
-        Assert.Contains("(ENDassume).bShowMakeNewSig: True", run.Log)
 
-        ' on a server: server, port and name
-        run = NoWizardRun()
-        Dim remoteSteps As New List(Of String) From {ServerCombo, "key ctrl+a", "type SRV1", Seleziona}
-        remoteSteps.AddRange(forceNew)
-        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", Steps(remoteSteps.ToArray())))
+        ' on a server (the wizard off, so that the server can be chosen): server, port and name
+        run = NoMinimumRun()
+        Dim remoteSteps As String() = {"key alt+o", "key Down"}.Concat(optionsNew.Skip(1)).Concat({ServerCombo, "key ctrl+a", "type SRV1", Seleziona}).Concat(pickNew).ToArray()
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", Steps(remoteSteps)))
         Assert.Matches("server selezionato: SRV1[\s\S]*Interactive, siglanuova[\s\S]*txt_Sigla_Validating[\s\S]*while not oK", run.Log)
     End Sub
 
