@@ -58,13 +58,15 @@ Namespace Global.GistCore
             Return result
         End Function
 
-        ''' <summary>Whether the chosen server is this PC: the local installer, or this PC's name.</summary>
+        ''' <summary>Whether the chosen server is this PC: the local installer, no server chosen, or this PC's name.</summary>
         Friend Function IsThisPC(ByVal p_GlobalData As GlobalData) As Boolean
-            Return p_GlobalData.Modes.UseLocalInstaller OrElse String.Equals(p_GlobalData.UIforms.NomeIpServer, Environment.MachineName, StringComparison.OrdinalIgnoreCase)
+            Return p_GlobalData.Modes.UseLocalInstaller OrElse p_GlobalData.UIforms.NomeIpServer = String.Empty OrElse
+                   String.Equals(p_GlobalData.UIforms.NomeIpServer, Environment.MachineName, StringComparison.OrdinalIgnoreCase)
         End Function
 
         ''' <summary>
-        ''' The root folder of the sigla to install: the local folder chosen for a local sigla, else
+        ''' The root folder of the sigla to install: the local folder chosen for a local sigla (or its
+        ''' installation's root), else
         ''' its root on the server (relative roots from the server's folder; a new sigla under the
         ''' server's GisAppliRootPath).
         ''' </summary>
@@ -72,6 +74,9 @@ Namespace Global.GistCore
             With p_GlobalData
                 If IsThisPC(p_GlobalData) Then
                     If .Paths.gisrootLocalpath <> String.Empty Then Return .Paths.gisrootLocalpath
+                    If .ActiveGIS.Installazioni.ContainsKey(.ActiveGIS.InfoSiglaToInstall.Nome) Then
+                        Return CType(.ActiveGIS.Installazioni(.ActiveGIS.InfoSiglaToInstall.Nome), s__Installation_SiglaIni).GiSLocal.GisRootPath
+                    End If
                     Return .ActiveGIS.InfoSiglaToInstall.RootPath
                 End If
                 Dim server As String = RemoteExecute.ServerFolder(p_GlobalData, .UIforms.NomeIpServer)
