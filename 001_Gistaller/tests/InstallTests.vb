@@ -20,4 +20,22 @@ Public Class InstallTests
         Assert.Matches("t_name: DEMO[\s\S]*NO, add checked[\s\S]*CanStartInstaller\s+\S+\s+False", run.Log)
     End Sub
 
+    <Fact>
+    Public Sub Installa_OnAServerSigla_RecordsTheVersionInItsInfoFile()
+        Dim run As New GistallerRun()
+        run.WriteFile(Path.Combine("installer", "gist.ini"), "[GIST]" & vbLf & "gTipoGist=bc" & vbLf)
+        Assert.Equal(0, run.Run({Starter}, "while not oK", "search --onlyvisible --name ^vm$ mousemove --window %1 20 8 click 1", "key ctrl+a", "type SRV1",
+                                GistallerRun.Click("&Seleziona"), GistallerRun.ClickSelector(72, 100), GistallerRun.Click("&Installa >")))
+        Assert.Contains("SiglaVinstallata=2021.04.1.0", File.ReadAllText(Path.Combine(run.Sample, "servers", "SRV1", "ALFA_GiDesk.ini")))
+    End Sub
+
+    <Fact>
+    Public Sub GisLive_InstallsWithoutADialog()
+        Dim run As New GistallerRun()
+        run.WriteFile(Path.Combine("installer", "GistSettings.ini"), "[GisLive]" & vbLf & "IsOn=1" & vbLf & "Modo=1" & vbLf)
+        Assert.Equal(0, run.Run({Starter}, String.Empty))
+        Assert.Contains("GiDeskVersion=2021.04.1.0", File.ReadAllText(Path.Combine(run.Sample, "gidesk", "installazioni.ini")))
+        Assert.DoesNotContain("while not oK", run.Log)
+    End Sub
+
 End Class
