@@ -15,6 +15,14 @@ Friend Class GistallerRun
     ''' <summary>The user-cancel code 2147483583 as the process ends with it (its low byte).</summary>
     Public Const UserCancelCode As Integer = 191
 
+    ''' <summary>The server combo of the selector (it shows this PC's name).</summary>
+    Public Const ServerCombo As String = "search --onlyvisible --name ^vm$ mousemove --window %1 20 8 click 1"
+
+    ''' <summary>p_steps, then Esci and Yes.</summary>
+    Public Shared Function ThenEsciYes(ByVal ParamArray p_steps As String()) As String()
+        Return p_steps.Concat(EsciYes).ToArray()
+    End Function
+
     ''' <summary>The step that clicks the button whose text is p_text.</summary>
     Public Shared Function Click(ByVal p_text As String) As String
         Return "search --onlyvisible --name ^" & p_text.Replace(" ", ".") & "$ mousemove --window %1 10 10 click 1"

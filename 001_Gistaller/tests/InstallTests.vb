@@ -14,9 +14,8 @@ Public Class InstallTests
         Assert.Contains("GiDeskVersion=2021.04.1.0", File.ReadAllText(Path.Combine(run.Sample, "gidesk", "installazioni.ini")))
         Assert.Matches("ClientInstaller.RunInstall: GiDesk 2021.04.1.0[\s\S]*AbEnd, code: 0", run.Log)
 
-        Dim steps As New List(Of String) From {GistallerRun.ClickSelector(72, 100), GistallerRun.Click("&Installa >"), "key Return"}
-        steps.AddRange(GistallerRun.EsciYes)
-        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", steps.ToArray()))
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK",
+            GistallerRun.ThenEsciYes(GistallerRun.ClickSelector(72, 100), GistallerRun.Click("&Installa >"), "key Return")))
         Assert.Matches("t_name: DEMO[\s\S]*NO, add checked[\s\S]*CanStartInstaller\s+\S+\s+False", run.Log)
     End Sub
 
@@ -24,7 +23,7 @@ Public Class InstallTests
     Public Sub Installa_OnAServerSigla_RecordsTheVersionInItsInfoFile()
         Dim run As New GistallerRun()
         run.WriteFile(Path.Combine("installer", "gist.ini"), "[GIST]" & vbLf & "gTipoGist=bc" & vbLf)
-        Assert.Equal(0, run.Run({Starter}, "while not oK", "search --onlyvisible --name ^vm$ mousemove --window %1 20 8 click 1", "key ctrl+a", "type SRV1",
+        Assert.Equal(0, run.Run({Starter}, "while not oK", GistallerRun.ServerCombo, "key ctrl+a", "type SRV1",
                                 GistallerRun.Click("&Seleziona"), GistallerRun.ClickSelector(72, 100), GistallerRun.Click("&Installa >")))
         Assert.Contains("SiglaVinstallata=2021.04.1.0", File.ReadAllText(Path.Combine(run.Sample, "servers", "SRV1", "ALFA_GiDesk.ini")))
     End Sub

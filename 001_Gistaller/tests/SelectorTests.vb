@@ -63,9 +63,8 @@ Public Class SelectorTests
         Dim run As New GistallerRun()
         Dim settings As String = File.ReadAllText(run.Settings).Replace("GISELCOBOLMODE=Default", "GISELCOBOLMODE=Dialog")
         File.WriteAllText(run.Settings, settings)
-        Dim steps As New List(Of String) From {"key alt+o"}
-        steps.AddRange(GistallerRun.EsciYes)
-        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "RequestCobolFromUser()", steps.ToArray()))
+        Dim steps As String() = GistallerRun.ThenEsciYes("key alt+o")
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "RequestCobolFromUser()", steps))
         ' the dialog chose Micro Focus 7.x: its runtime is looked for, and missing it routes to the server wizard
         Assert.Contains(Path.Combine(run.Sample, "cobol", "700", "bin", "wrun32.exe"), run.Log)
         Assert.Contains("(GoGist).Starting_WizardServerOnly", run.Log)
@@ -74,18 +73,16 @@ Public Class SelectorTests
     <Fact>
     Public Sub Options_ChangesReachUIoptions_AndTheRoutingRunsAgain()
         Dim run As New GistallerRun()
-        Dim steps As New List(Of String) From {"key alt+o", "key Down", "key Tab Tab Tab Tab", "key Return"}
-        steps.AddRange(GistallerRun.EsciYes)
-        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", steps.ToArray()))
+        Dim steps As String() = GistallerRun.ThenEsciYes("key alt+o", "key Down", "key Tab Tab Tab Tab", "key Return")
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", steps))
         Assert.Matches("Starting_WizardLocalOnly[\s\S]*Nuovo valore \.EnableWizard: False[\s\S]*TryBestUIWizard[\s\S]*Starting_NoWiz", run.Log)
     End Sub
 
     <Fact>
     Public Sub Esci_AsksFirst_NoGoesBackToTheSelector()
         Dim run As New GistallerRun()
-        Dim steps As New List(Of String) From {GistallerRun.Click("&Esci"), "key Return"}
-        steps.AddRange(GistallerRun.EsciYes)
-        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", steps.ToArray()))
+        Dim steps As String() = GistallerRun.ThenEsciYes(GistallerRun.Click("&Esci"), "key Return")
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", steps))
         Assert.Matches("but_Exit_Click[\s\S]*but_Exit_Click[\s\S]*AbEnd, code: 2147483583, user cancel: True", run.Log)
     End Sub
 

@@ -5,7 +5,7 @@ Imports Xunit
 Public Class ServerTests
 
     Private Const Starter As String = "/STARTER:SETUP,P1,S1"
-    Private Const ServerCombo As String = "search --onlyvisible --name ^vm$ mousemove --window %1 20 8 click 1"
+    Private Const ServerCombo As String = GistallerRun.ServerCombo
     Private Const Seleziona As String = "search --onlyvisible --name ^&Seleziona$ mousemove --window %1 10 10 click 1"
 
     ''' <summary>A sample run with the gisenv installer (no wizard: the server is free to choose).</summary>
@@ -23,16 +23,10 @@ Public Class ServerTests
         Return run
     End Function
 
-    Private Shared Function Steps(ByVal ParamArray p_steps As String()) As String()
-        Dim all As New List(Of String)(p_steps)
-        all.AddRange(GistallerRun.EsciYes)
-        Return all.ToArray()
-    End Function
-
     <Fact>
     Public Sub Seleziona_ListsTheServersSigle_AndTheNextRunOffersTheServer()
         Dim run As GistallerRun = NoWizardRun()
-        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", Steps(ServerCombo, "key ctrl+a", "type SRV1", Seleziona)))
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", GistallerRun.ThenEsciYes(ServerCombo, "key ctrl+a", "type SRV1", Seleziona)))
         Assert.Matches("server selezionato: SRV1[\s\S]*treeAdd: ALFA[\s\S]*treeAdd: BETA", run.Log)
         Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", GistallerRun.EsciYes))
         Assert.Contains("servername: SRV1", run.Log)
@@ -43,7 +37,7 @@ Public Class ServerTests
         Dim run As GistallerRun = NoWizardRun()
         Dim list As String = "search --onlyvisible --name ^Selezionare mousemove --window %1 "
         Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK",
-            Steps(GistallerRun.ClickSelector(535, 35), list & "282 309 click 1", "key Return",
+            GistallerRun.ThenEsciYes(GistallerRun.ClickSelector(535, 35), list & "282 309 click 1", "key Return",
                   list & "60 40 click 1", list & "282 339 click 1", Seleziona)))
         Assert.Matches("GetPCList: 1[\s\S]*server selezionato: 127\.0\.0\.2[\s\S]*treeAdd: ALFA", run.Log)
     End Sub
@@ -52,7 +46,7 @@ Public Class ServerTests
     Public Sub PickingASigla_ChecksThePacksThatNeedInstalling()
         Dim run As GistallerRun = NoWizardRun()
         Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK",
-            Steps(ServerCombo, "key ctrl+a", "type SRV1", Seleziona, GistallerRun.ClickSelector(72, 100), GistallerRun.ClickSelector(72, 116))))
+            GistallerRun.ThenEsciYes(ServerCombo, "key ctrl+a", "type SRV1", Seleziona, GistallerRun.ClickSelector(72, 100), GistallerRun.ClickSelector(72, 116))))
         Assert.Matches("t_name: ALFA[\s\S]*SI, add checked[\s\S]*t_name: BETA[\s\S]*NO, add checked", run.Log)
     End Sub
 
@@ -84,13 +78,13 @@ Public Class ServerTests
         Dim pickNew As String() = {GistallerRun.ClickSelector(72, 100), GistallerRun.Click("&Installa >"), "sleep 2", "type NUOVA", "key alt+d"}
         ' local installer: the new sigla's folder and name
         Dim run As GistallerRun = NoMinimumRun()
-        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", Steps(optionsNew.Concat(pickNew).ToArray())))
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", GistallerRun.ThenEsciYes(optionsNew.Concat(pickNew).ToArray())))
         Assert.Matches("Interactive, siglanuova[\s\S]*txt_SiglaInstallazione_Validating[\s\S]*while not oK", run.Log)
 
         ' on a server (the wizard off, so that the server can be chosen): server, port and name
         run = NoMinimumRun()
         Dim remoteSteps As String() = {"key alt+o", "key Down"}.Concat(optionsNew.Skip(1)).Concat({ServerCombo, "key ctrl+a", "type SRV1", Seleziona}).Concat(pickNew).ToArray()
-        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", Steps(remoteSteps)))
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", GistallerRun.ThenEsciYes(remoteSteps)))
         Assert.Matches("server selezionato: SRV1[\s\S]*Interactive, siglanuova[\s\S]*txt_Sigla_Validating[\s\S]*while not oK", run.Log)
     End Sub
 
@@ -113,7 +107,7 @@ Public Class ServerTests
         Dim run As GistallerRun = NoWizardRun()
         Dim patchIni As String = Path.Combine(run.Sample, "servers", "SRV1", "patch.ini")
         File.WriteAllText(patchIni, "[Patch]" & vbLf & "Pack=missing" & vbLf)
-        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", Steps(ServerCombo, "key ctrl+a", "type SRV1", Seleziona)))
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", GistallerRun.ThenEsciYes(ServerCombo, "key ctrl+a", "type SRV1", Seleziona)))
         Assert.Matches("CheckAndExecuteServerPatching: \S+missing\s+\S+\s+False", run.Log)
         Assert.True(File.Exists(patchIni))
 
