@@ -1,10 +1,12 @@
 #!/bin/bash
 # Starts Gistaller on a fresh copy of the sample environment in stubs/, in a virtual X display.
-# Arguments go to Gistaller (for example /STARTER:SETUP,P1,S1); the copy is left in $SAMPLE.
+# Arguments go to Gistaller (for example /STARTER:SETUP,P1,S1); it runs in the copy, left in $SAMPLE.
 set -euo pipefail
 cd "$(dirname "$0")"
 dotnet build 001_Gistaller/src/Gistaller.vbproj
 SAMPLE=${SAMPLE:-$(mktemp -d)/sample}
 cp -r stubs "$SAMPLE"
 echo "sample environment: $SAMPLE"
-GISTALLERSYS="$SAMPLE/gistallersys.ini" xvfb-run -a env MONO_IOMAP=all mono 001_Gistaller/src/bin/Debug/net48/Gistaller.exe "$@"
+exe="$PWD/001_Gistaller/src/bin/Debug/net48/Gistaller.exe"
+cd "$SAMPLE"
+GISTALLERSYS="$SAMPLE/gistallersys.ini" xvfb-run -a env MONO_IOMAP=all mono "$exe" "$@"

@@ -72,13 +72,14 @@ Friend Class GistallerRun
     End Property
 
     ''' <summary>
-    ''' Starts the program with p_args, waits until its log holds p_waitFor (when given), then
+    ''' Starts the program with p_args in the sample folder (as start.sh does), waits until its log holds p_waitFor (when given), then
     ''' runs each xdotool step in turn and returns the exit code.
     ''' </summary>
     Public Function Run(ByVal p_args As String(), ByVal p_waitFor As String, ByVal ParamArray p_steps As String()) As Integer
         Dim info As New ProcessStartInfo("mono")
         info.Arguments = """" & Path.Combine(AppContext.BaseDirectory, "Gistaller.exe") & """ " & String.Join(" ", p_args)
         info.UseShellExecute = False
+        info.WorkingDirectory = Sample
         info.EnvironmentVariables("MONO_IOMAP") = "all"
         If Settings Is Nothing Then
             info.EnvironmentVariables.Remove("GISTALLERSYS")

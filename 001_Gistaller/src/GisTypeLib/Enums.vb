@@ -127,15 +127,18 @@ Namespace Global.GisTypeLib.Enums
         MonoSiteMulti
     End Enum
 
-    ''' <summary>Product; GiDesk and giserver keep this case, their ToString is compared.</summary>
+    ''' <summary>
+    ''' Product; GiDesk and giserver keep this case, their ToString is compared. The applicativi are
+    ''' GisStudio's (the selector never names GisStudio otherwise, and its risk confirmation asks for it).
+    ''' </summary>
     Public Enum e__GistallerProduct
         GiDesk
         giserver
         Applicativo
         InfoDbp = Applicativo
+        GisStudio = Applicativo
         Language
         Provvigioni
-        GisStudio
     End Enum
 
     ''' <summary>gisboot.ini $_GisUserAddType: 1 add local, 2 add domain.</summary>

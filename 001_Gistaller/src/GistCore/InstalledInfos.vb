@@ -65,18 +65,17 @@ Namespace Global.GistCore
         End Function
 
         ''' <summary>
-        ''' The root folder of the sigla to install: the local folder chosen for a local sigla (or its
-        ''' installation's root), else
-        ''' its root on the server (relative roots from the server's folder; a new sigla under the
+        ''' The root folder of the sigla to install: a local sigla's installation root (for a new
+        ''' one, the folder chosen for it), else its root on the server (relative roots from the server's folder; a new sigla under the
         ''' server's GisAppliRootPath).
         ''' </summary>
         Friend Function SiglaRoot(ByVal p_GlobalData As GlobalData) As String
             With p_GlobalData
                 If IsThisPC(p_GlobalData) Then
-                    If .Paths.gisrootLocalpath <> String.Empty Then Return .Paths.gisrootLocalpath
                     If .ActiveGIS.Installazioni.ContainsKey(.ActiveGIS.InfoSiglaToInstall.Nome) Then
                         Return CType(.ActiveGIS.Installazioni(.ActiveGIS.InfoSiglaToInstall.Nome), s__Installation_SiglaIni).GiSLocal.GisRootPath
                     End If
+                    If .Paths.gisrootLocalpath <> String.Empty Then Return .Paths.gisrootLocalpath
                     Return .ActiveGIS.InfoSiglaToInstall.RootPath
                 End If
                 Dim server As String = RemoteExecute.ServerFolder(p_GlobalData, .UIforms.NomeIpServer)
