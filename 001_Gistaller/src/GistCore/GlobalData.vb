@@ -45,7 +45,7 @@ Namespace Global.GistCore
             Public LocalCount As Integer
             Public SelectedServersCount As Integer
             Public SelectedServersNames As New List(Of String)
-            Public SigleDelServer As New Dictionary(Of String, s__InfoSiglaInstallazione)
+            Public SigleDelServer As New Hashtable
             Public TerminalServiceType As e__TerminalServices
         End Class
 
