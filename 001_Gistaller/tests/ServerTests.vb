@@ -16,7 +16,7 @@ Public Class ServerTests
     End Function
 
     ''' <summary>A sample run whose GiDesk pack has no minimum version, so that a new sigla gets it.</summary>
-    Private Shared Function NoMinimumRun() As GistallerRun
+    Friend Shared Function NoMinimumRun() As GistallerRun
         Dim run As New GistallerRun()
         Dim packs As String = Path.Combine(run.Sample, "installer", "gistlprobase.ini")
         File.WriteAllText(packs, File.ReadAllText(packs).Replace("V_Minime=", "; V_Minime="))
@@ -72,19 +72,27 @@ Public Class ServerTests
         Assert.Matches("p_event.NewValue[.:\s]+Unchecked[\s\S]*Selection UNchanged[\s\S]*p_event.NewValue[.:\s]+Unchecked[\s\S]*user message: Troppi tentativi\.", run.Log)
     End Sub
 
+    ''' <summary>
+    ''' The steps to a new sigla named NUOVA: the options show "Crea Nuova Sigla" always (on a server,
+    ''' the wizard goes off too, so that SRV1 can be chosen), then it is picked and named.
+    ''' </summary>
+    Friend Shared Function NewSiglaSteps(ByVal p_onServer As Boolean) As String()
+        Dim optionsNew As String() = {"key alt+o", "key Tab", "key Up", "key Tab Tab Tab", "key Return", "sleep 3"}
+        Dim pickNew As String() = {GistallerRun.ClickSelector(72, 100), GistallerRun.Click("&Installa >"), "sleep 2", "type NUOVA"}
+        If Not p_onServer Then Return optionsNew.Concat(pickNew).ToArray()
+        Return {"key alt+o", "key Down"}.Concat(optionsNew.Skip(1)).Concat({ServerCombo, "key ctrl+a", "type SRV1", Seleziona}).Concat(pickNew).ToArray()
+    End Function
+
     <Fact>
     Public Sub CreaNuovaSigla_OpensTheLocalOrTheRemoteDialog_AndIndietroGoesBack()
-        Dim optionsNew As String() = {"key alt+o", "key Tab", "key Up", "key Tab Tab Tab", "key Return", "sleep 3"}
-        Dim pickNew As String() = {GistallerRun.ClickSelector(72, 100), GistallerRun.Click("&Installa >"), "sleep 2", "type NUOVA", "key alt+d"}
         ' local installer: the new sigla's folder and name
         Dim run As GistallerRun = NoMinimumRun()
-        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", GistallerRun.ThenEsciYes(optionsNew.Concat(pickNew).ToArray())))
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", GistallerRun.ThenEsciYes(NewSiglaSteps(False).Concat({"key alt+d"}).ToArray())))
         Assert.Matches("Interactive, siglanuova[\s\S]*txt_SiglaInstallazione_Validating[\s\S]*while not oK", run.Log)
 
-        ' on a server (the wizard off, so that the server can be chosen): server, port and name
+        ' on a server: server, port and name
         run = NoMinimumRun()
-        Dim remoteSteps As String() = {"key alt+o", "key Down"}.Concat(optionsNew.Skip(1)).Concat({ServerCombo, "key ctrl+a", "type SRV1", Seleziona}).Concat(pickNew).ToArray()
-        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", GistallerRun.ThenEsciYes(remoteSteps)))
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", GistallerRun.ThenEsciYes(NewSiglaSteps(True).Concat({"key alt+d"}).ToArray())))
         Assert.Matches("server selezionato: SRV1[\s\S]*Interactive, siglanuova[\s\S]*txt_Sigla_Validating[\s\S]*while not oK", run.Log)
     End Sub
 

@@ -16,4 +16,10 @@ Public Class VersionTests
         Assert.Equal("2021.04.1.0", CommonFX.CFX_Ver2String(CommonFX.CFX_String2Ver("2021.4.1")))
     End Sub
 
+    <Fact>
+    Public Sub PaddedVersions_OrderPacksByVersionNumber()
+        Dim versions As String() = {"2021.10.1.0", "2021.9.1.0", "2021.9.0.12"}
+        Assert.Equal({"2021.9.0.12", "2021.9.1.0", "2021.10.1.0"}, versions.OrderBy(Function(v) CommonFX.CFX_String2PaddedString(v)))
+    End Sub
+
 End Class
