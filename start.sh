@@ -1,11 +1,12 @@
 #!/bin/bash
-# Starts Gistaller on a fresh copy of the sample environment in stubs/, in a virtual X display.
+# Starts Gistaller on a copy of the sample environment in stubs/ (a fresh one unless $SAMPLE exists),
+# in a virtual X display.
 # Arguments go to Gistaller (for example /STARTER:SETUP,P1,S1); it runs in the copy, left in $SAMPLE.
 set -euo pipefail
 cd "$(dirname "$0")"
 dotnet build 001_Gistaller/src/Gistaller.vbproj
 SAMPLE=${SAMPLE:-$(mktemp -d)/sample}
-cp -r stubs "$SAMPLE"
+[ -e "$SAMPLE" ] || cp -r stubs "$SAMPLE"
 echo "sample environment: $SAMPLE"
 exe="$PWD/001_Gistaller/src/bin/Debug/net48/Gistaller.exe"
 cd "$SAMPLE"
