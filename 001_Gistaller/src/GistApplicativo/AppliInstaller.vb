@@ -15,7 +15,7 @@ Namespace Global.GistApplicativo
             Logging.Writelog("RunAppliInstaller " & p_seq.ToString & "/" & p_total.ToString & ": " & pack.Name & " " & pack.V_product & " -> " & root)
             If Not Global.Gistaller.SupportFx.Fx_CopyDir(Storage.PackFolder(p_GlobalData, pack), root) Then Return False
             InstalledInfos.RecordPack(p_GlobalData, pack)
-            RemoteExecute.ReleaseUserLocks(p_GlobalData)
+            RemoteExecute.ReleaseUserLocks(root)
             Return True
         End Function
 

@@ -89,9 +89,9 @@ Namespace Global.GistCore
             Return True
         End Function
 
-        ''' <summary>Removes the installer's lock from the sigla's root.</summary>
-        Friend Sub ReleaseUserLocks(ByVal p_GlobalData As GlobalData)
-            Dim lockFile As String = Path.Combine(InstalledInfos.SiglaRoot(p_GlobalData), c_InstallerLock)
+        ''' <summary>Removes the installer's lock from the sigla's root p_root.</summary>
+        Friend Sub ReleaseUserLocks(ByVal p_root As String)
+            Dim lockFile As String = Path.Combine(p_root, c_InstallerLock)
             If File.Exists(lockFile) Then File.Delete(lockFile)
         End Sub
 

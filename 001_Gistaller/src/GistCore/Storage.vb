@@ -102,7 +102,7 @@ Namespace Global.GistCore
         ''' sections Unattended, GisLive and MultInstaller.
         ''' </summary>
         Public Function Get_GistSettings(ByVal p_GlobalData As GlobalData) As Boolean
-            Dim setPath As String = Path.Combine(p_GlobalData.gv_GSYS.GetGistallerSysData.GISTALLERDIR, "GistSettings.ini")
+            Dim setPath As String = GistSettingsPath(p_GlobalData)
             p_GlobalData.GistSettingsIsOn = File.Exists(setPath)
             Logging.Writelog("Get_GistSettings: " & setPath & ", present: " & p_GlobalData.GistSettingsIsOn.ToString)
             If Not p_GlobalData.GistSettingsIsOn Then Return True
@@ -291,6 +291,10 @@ Namespace Global.GistCore
             Return True
         End Function
 
+        Private Function GistSettingsPath(ByVal p_GlobalData As GlobalData) As String
+            Return Path.Combine(p_GlobalData.gv_GSYS.GetGistallerSysData.GISTALLERDIR, "GistSettings.ini")
+        End Function
+
         Private Function PreAppliPath(ByVal p_GlobalData As GlobalData) As String
             Return Path.Combine(p_GlobalData.gv_GSYS.GetGistallerSysData.GISTEMP, "pre_appli.ini")
         End Function
@@ -310,7 +314,7 @@ Namespace Global.GistCore
         ''' <summary>For the multi-installer, adds the product being installed to the chain's installed products.</summary>
         Public Function Update_GistSettingsMultiList(ByVal p_GlobalData As GlobalData) As Boolean
             If Not p_GlobalData.GistSettings.MultInstaller.IsOn Then Return True
-            Dim setPath As String = Path.Combine(p_GlobalData.gv_GSYS.GetGistallerSysData.GISTALLERDIR, "GistSettings.ini")
+            Dim setPath As String = GistSettingsPath(p_GlobalData)
             Dim installed As New List(Of String)(IniValue(setPath, "MultInstaller", "Installed", String.Empty).Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries))
             If Not installed.Contains(p_GlobalData.Product.InfoProdottoAttivo.NomeInterno) Then installed.Add(p_GlobalData.Product.InfoProdottoAttivo.NomeInterno)
             Dim tf As New GisIniFile.GetPut With {.FileName = setPath, .SectionName = "MultInstaller", .EntryName = "Installed"}
@@ -324,7 +328,7 @@ Namespace Global.GistCore
         ''' </summary>
         Public Function Update_GistSettingsMultiIni(ByVal p_GlobalData As GlobalData) As Boolean
             If Not p_GlobalData.GistSettings.MultInstaller.IsOn Then Return True
-            Dim tf As New GisIniFile.GetPut With {.FileName = Path.Combine(p_GlobalData.gv_GSYS.GetGistallerSysData.GISTALLERDIR, "GistSettings.ini"), .SectionName = "MultInstaller"}
+            Dim tf As New GisIniFile.GetPut With {.FileName = GistSettingsPath(p_GlobalData), .SectionName = "MultInstaller"}
             tf.EntryName = "IsFirstRun"
             tf.PutValue("0")
             tf.EntryName = "Sigla"

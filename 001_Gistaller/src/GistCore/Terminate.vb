@@ -36,8 +36,7 @@ Namespace Global.GistCore
                 MsgBox(p_userMessage, MsgBoxStyle.Critical, GistCoreGlobal.GistallerTitle)
             End If
             Try
-                DeleteIfThere(p_GlobalData.Paths.Gistaller_P.gistlocker)
-                DeleteIfThere(p_GlobalData.Paths.Gistaller_P.gistbootinipath)
+                RemoveLockSetting(p_GlobalData, True, p_code)
             Catch ex As Exception
                 Logging.Writelog("AbEnd cleanup: " & ex.Message)
             End Try
