@@ -21,8 +21,7 @@ Public Class InstallTests
 
     <Fact>
     Public Sub Installa_OnAServerSigla_RecordsTheVersionInItsInfoFile()
-        Dim run As New GistallerRun()
-        run.WriteFile(Path.Combine("installer", "gist.ini"), "[GIST]" & vbLf & "gTipoGist=bc" & vbLf)
+        Dim run As GistallerRun = ServerTests.NoWizardRun()
         Assert.Equal(0, run.Run({Starter}, "while not oK", GistallerRun.ServerCombo, "key ctrl+a", "type SRV1",
                                 GistallerRun.Click("&Seleziona"), GistallerRun.ClickSelector(72, 100), GistallerRun.Click("&Installa >")))
         Assert.Contains("SiglaVinstallata=2021.04.1.0", File.ReadAllText(Path.Combine(run.Sample, "servers", "SRV1", "ALFA_GiDesk.ini")))
@@ -140,12 +139,11 @@ Public Class InstallTests
 
     <Fact>
     Public Sub AServerPack_WithAcuthinRunning_AsksAbortRetryIgnore_AndAbortStops()
-        Dim run As New GistallerRun()
+        Dim run As GistallerRun = ServerTests.NoWizardRun()
         run.WriteFile(Path.Combine("installer", "gistlprobase.ini"), "[giserver]" & vbLf & "BundleDesc=GIS Server" & vbLf & "SubProdotto=GISERVER" & vbLf & "DllModule=GistServer" & vbLf & "V_product=2021.04.1.0" & vbLf)
         File.AppendAllText(Path.Combine(run.Sample, "installer", "elencoprodotti.ini"), "[GIS Server]" & vbLf & "NomeInterno=giserver" & vbLf)
         Directory.CreateDirectory(Path.Combine(run.Sample, "installer", "giserver"))
         run.WriteFile(Path.Combine("installer", "giserver", "giserver.txt"), String.Empty)
-        run.WriteFile(Path.Combine("installer", "gist.ini"), "[GIST]" & vbLf & "gTipoGist=bc" & vbLf)
         Dim fake As String = Path.Combine(run.Sample, "acuthin")
         File.Copy("/bin/sleep", fake)
         ' acuthin starts once the selector is up; Retry asks again, Abort stops

@@ -9,7 +9,7 @@ Public Class ServerTests
     Private Const Seleziona As String = "search --onlyvisible --name ^&Seleziona$ mousemove --window %1 10 10 click 1"
 
     ''' <summary>A sample run with the gisenv installer (no wizard: the server is free to choose).</summary>
-    Private Shared Function NoWizardRun() As GistallerRun
+    Friend Shared Function NoWizardRun() As GistallerRun
         Dim run As New GistallerRun()
         run.WriteFile(Path.Combine("installer", "gist.ini"), "[GIST]" & vbLf & "gTipoGist=bc" & vbLf)
         Return run
