@@ -1186,10 +1186,12 @@ Public Module GoGist
                 ' see them.
                 SetEnvironmentVariable(Storage.m_LastInstalledName, "FALSE")  ' esegui una volta: diventa FALSE !
                 SetEnvironmentVariable(gv_GlobalData.GistSettings.MultInstaller.PRODUCT_NextInstallName, "TRUE")
-                ' This moves this process's own current directory to the Windows system folder.
-                ' The new installer gets its WorkingDirectory set separately below, so this line
-                ' does not decide where the child starts.
-                CurrentDirectory = System.Environment.GetFolderPath(Environment.SpecialFolder.System)
+                ' This moves this process's own current directory to the Windows system folder;
+                ' where there is none (Mono), it stays as it is. The new installer gets its
+                ' WorkingDirectory set separately below, so this line does not decide where the
+                ' child starts.
+                Dim systemdir As String = System.Environment.GetFolderPath(Environment.SpecialFolder.System)
+                If systemdir <> String.Empty Then CurrentDirectory = systemdir
                 ' The pause with message pumping on both sides lets the closed splash screen and
                 ' the starting form repaint before the new process appears.
                 DoEvents()

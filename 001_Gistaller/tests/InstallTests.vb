@@ -81,10 +81,16 @@ Public Class InstallTests
 
     <Fact>
     Public Sub MultiInstaller_PreparesTheNextInstaller_OrShowsWhyItCannot()
-        ' Mono has no system folder to move into before the start: that step ends the run
+        ' the next installer (the sample's stand-in) is started with its variables, and the run ends with 0
         Dim run As GistallerRun = MultiInstallerRun("GisCont")
-        Assert.Equal(1, run.Run({Starter}, "while not oK", GistallerRun.ClickSelector(72, 100), GistallerRun.Click("&Installa >"), "sleep 3", "key Return"))
-        Assert.Matches("Avvio nuovo installatore: dvd/Gistudio.auto/GisCont/GISSETUP.exe[\s\S]*RemoveLockSetting[\s\S]*setenv: GisCont true[\s\S]*AbEnd, code: 1", run.Log)
+        Assert.Equal(0, run.Run({Starter}, "while not oK", GistallerRun.ClickSelector(72, 100), GistallerRun.Click("&Installa >")))
+        Assert.Matches("Avvio nuovo installatore: dvd/Gistudio.auto/GisCont/GISSETUP.exe[\s\S]*RemoveLockSetting[\s\S]*setenv: GisCont true[\s\S]*Start NewInstaller", run.Log)
+        Dim record As String = Path.Combine(run.Sample, "dvd", "Gistudio.auto", "GisCont", "next-installer.txt")
+        For waited As Integer = 0 To 20
+            If File.Exists(record) Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
+        Assert.Matches("folder=\S+GisCont GIST_LASTINSTALLED=FALSE GisCont=TRUE", File.ReadAllText(record))
 
         run = MultiInstallerRun("Manca")
         Assert.Equal(1, run.Run({Starter}, "while not oK", GistallerRun.ClickSelector(72, 100), GistallerRun.Click("&Installa >"), "sleep 3", "key Return", "key Return"))
