@@ -91,8 +91,7 @@ Namespace Global.GistCore
 
         ''' <summary>Removes the installer's lock from the sigla's root p_root.</summary>
         Friend Sub ReleaseUserLocks(ByVal p_root As String)
-            Dim lockFile As String = Path.Combine(p_root, c_InstallerLock)
-            If File.Exists(lockFile) Then File.Delete(lockFile)
+            Terminate.DeleteIfThere(Path.Combine(p_root, c_InstallerLock))
         End Sub
 
     End Module

@@ -48,7 +48,7 @@ Namespace Global.GistCore
             Environment.Exit(p_code)
         End Sub
 
-        Private Sub DeleteIfThere(ByVal p_path As String)
+        Friend Sub DeleteIfThere(ByVal p_path As String)
             If p_path <> String.Empty AndAlso File.Exists(p_path) Then File.Delete(p_path)
         End Sub
 
