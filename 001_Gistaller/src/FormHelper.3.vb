@@ -593,10 +593,12 @@ Partial Module FormHelper
             ' The table starts with capacity 64 and grows as needed. It must be filled here before
             ' ListViewPro_CheckItems reads it.
             If ListViewPro_BuildList(t_dictionary) = False Then
+                Call PopLog()
                 Return False
             End If
 
             If ListViewPro_CheckItems(t_dictionary) = False Then
+                Call PopLog()
                 Return False
             End If
 

@@ -218,17 +218,15 @@ Partial Module FormHelper
                             If gv_GlobalData.Modes.GistallerType = e__GistallerType.GistallerForMaint Then
                                 Select Case gv_GlobalData.Product.GistallerProduct
                                     Case e__GistallerProduct.Gidesk, e__GistallerProduct.Giserver
-                                        ' Reusing t_enumpacks for this inner pass leaves the outer
-                                        ' Do While on an exhausted enumerator. In this mode the
-                                        ' outer loop therefore stops after the first pack that
-                                        ' needs installing.
-                                        t_enumpacks = gv_GlobalData.Product.ProductPacks.GetEnumerator()
+                                        ' The inner pass has its own enumerator, so the outer loop
+                                        ' goes on with the packs after this one.
+                                        Dim t_allpacks As IDictionaryEnumerator = gv_GlobalData.Product.ProductPacks.GetEnumerator()
 
                                         Logging.Writelog("Enum all packs...")
 
-                                        Do While t_enumpacks.MoveNext
+                                        Do While t_allpacks.MoveNext
                                             Logging.Writelog("Adding all AutoListViewItems as UNchecked ")
-                                            Dim t_productpack As s__ProductPacking = CType(t_enumpacks.Value, s__ProductPacking)
+                                            Dim t_productpack As s__ProductPacking = CType(t_allpacks.Value, s__ProductPacking)
 
                                             Dim t_AutoItems As IDictionaryEnumerator = t_productpack.ListaAutoListViewItem.GetEnumerator()
 
@@ -246,13 +244,13 @@ Partial Module FormHelper
                                                     t_listitem.SubItems.Add(t_autolistviewitem.Data)
                                                     ' The tag packs three fields separated by
                                                     ' Char.MinValue: the "@utoitem" marker, the
-                                                    ' InstallManager name and the key of the required
-                                                    ' pack. ListViewPro_CheckItems splits on the same
-                                                    ' character, so neither the name nor the key may
-                                                    ' contain it.
+                                                    ' InstallManager name and the key of the pack
+                                                    ' that holds the auto item. ListViewPro_CheckItems
+                                                    ' splits on the same character, so neither the
+                                                    ' name nor the key may contain it.
                                                     t_listitem.Tag = CType("@utoitem" & Char.MinValue _
                                                                                  & t_autolistviewitem.InstallManager & Char.MinValue _
-                                                                                 & t_choise.x_key, String)
+                                                                                 & CStr(t_allpacks.Key), String)
                                                     gv_frmSelector.lvw_Products.Items.Add(t_listitem)
                                                 End If
 

@@ -37,7 +37,7 @@ Partial Module FormHelper
             Logging.Writelog("t_prodinipath: " & t_prodinipath)
             '------------------------------------------------------------------------
             If IO.File.Exists(t_prodinipath) Then
-                Dim t_streader As New IO.StreamReader(t_prodinipath)
+                Using t_streader As New IO.StreamReader(t_prodinipath)
                 Dim t_bufferline As String
                 Dim t_bufferarray As String()
                 Dim t_tag As String
@@ -68,7 +68,7 @@ Partial Module FormHelper
 
                     End Select
                 Loop
-                t_streader.Close()
+                End Using
             End If
             Logging.Writelog("TreeViewPro_LoadAll_InfoDbp #3")
             ' This lookup runs on both branches, although only the local-only branch reads the
@@ -141,10 +141,11 @@ Partial Module FormHelper
                 t_currentsigla = t_userlistreader.ReadLine
                 If t_currentsigla Is Nothing Then Exit Do
                 Logging.Writelog(">line: " & t_currentsigla)
+                t_currentsigla = t_currentsigla.TrimEnd
 
-                ' This skips sigle already registered, for example by the info-file loader. The
-                ' check trims the line, but the untrimmed line is what gets stored.
-                If Not gv_GlobalData.ActiveGIS.SigleDelServer.ContainsKey(t_currentsigla.TrimEnd) Then
+                ' This skips sigle already registered, for example by the info-file loader, and a
+                ' sigla already read in another letter case. The trimmed line is what gets stored.
+                If Not gv_GlobalData.ActiveGIS.SigleDelServer.ContainsKey(t_currentsigla) AndAlso Not t_wsl.ContainsKey(t_currentsigla.ToLower) Then
                     Logging.Writelog(">add to sortedlist")
                     t_wsl.Add(t_currentsigla.ToLower, t_currentsigla)
                 End If
@@ -161,8 +162,7 @@ Partial Module FormHelper
             While tIDict.MoveNext
 
                 Dim t_infosigla As Structures.s__InfoSiglaInstallazione = New Structures.s__InfoSiglaInstallazione
-                ' The untrimmed original-case line is used for the Installazioni lookup. Only the
-                ' fallback branch trims it.
+                ' The trimmed original-case line is used for the Installazioni lookup.
                 tSigNome = tIDict.Value.ToString
                 Logging.Writelog("tSiglaNome: " & tSigNome)
                 '------------------------------------------------------------------------
@@ -184,9 +184,8 @@ Partial Module FormHelper
                 m_root.Nodes.Add(t_node)
                 t_node.EnsureVisible()
 
-                ' This Add has no ContainsKey guard and relies on the filter above. Lines that
-                ' differ only by trailing spaces both pass that filter and reach this Add with the
-                ' same trimmed name.
+                ' This Add has no ContainsKey guard and relies on the filter above, which lets each
+                ' trimmed name through once.
                 gv_GlobalData.ActiveGIS.SigleDelServer.Add(t_infosigla.Nome, t_infosigla)
             End While
 

@@ -37,7 +37,7 @@ Partial Friend Module FormHelper
                         'forzo local x to InstallGiDesk (FileSetup.infos) e Confermata in forms preview
                         Logging.Writelog("Btech Is Local (Setup-Selection), force local")
                         t_ServerToSelect = "(LOCALE: solo per questo pc)"
-                    End If
+                    Else
 
                     '-------------------------------------------------------------------
                     'force direttamente dal pack-Files
@@ -48,11 +48,12 @@ Partial Friend Module FormHelper
                             t_ServerToSelect = p_servername
 
                         ' This relies on the combo having a selected item. UpdateServerCombo
-                        ' always ends with index 0 selected on a non-empty list.
+                        ' always ends with an item selected on a non-empty list.
                         Case Else
                             'caso normale ... da form selector
                             t_ServerToSelect = gv_frmSelector.cbx_Computer.SelectedItem.ToString
                     End Select
+                    End If
             End Select
 
             'controllo server <> locale (Cartella di rete)
@@ -386,8 +387,8 @@ Partial Friend Module FormHelper
                     End If
 
                     'forzo locale x pe
-                    If gv_GlobalData.Modes.UseLocalInstaller = True Then
-                        ' Index 1 is the local entry added above.
+                    If gv_GlobalData.Modes.UseLocalInstaller = True AndAlso m_cbx.Items.Count > 1 Then
+                        ' Index 1 is the local entry, when it was added above.
                         gv_frmSelector.cbx_Computer.SelectedIndex = 1  'consento solo la categoria tipo filesystem/gistdesklocale
                     End If
 
@@ -530,8 +531,9 @@ Partial Friend Module FormHelper
                 gv_frmSelector.cbx_Computer.Items.Add(Environment.MachineName)
             End If
 
-            ' After the fallback the list is never empty, so selecting index 0 cannot fail.
-            gv_frmSelector.cbx_Computer.SelectedIndex = 0
+            ' After the fallback the list is never empty, so selecting index 0 cannot fail. A
+            ' row already chosen above (the forced local one) stays.
+            If gv_frmSelector.cbx_Computer.SelectedIndex < 0 Then gv_frmSelector.cbx_Computer.SelectedIndex = 0
             Logging.Writelog(Boolean.TrueString)
 
             PopLog()

@@ -231,14 +231,13 @@ Partial Friend Module FormHelper
             End Try
         End Sub
         ''' <summary>
-        ''' Picks the comparison for the column. Column 0 returns 0 for every pair, so the sort
-        ''' itself decides the order of names.
+        ''' Picks the comparison for the column. Column 0, the name, is compared as text.
         ''' </summary>
         Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer Implements IComparer.Compare
             Try
                 Select Case col
                     Case 0 'nome 
-                        Return 0
+                        Return Compare_String(x, y)
                     Case 1 'ver attuale
                         Return Compare_Version(x, y)
                     Case 2 'ver disp

@@ -49,7 +49,7 @@ Public Module GoGist
                     Logging.Writelog("gv_globaldata.GistSettings.GisLive.IsOn: " & _
                                               gv_globaldata.GistSettings.GisLive.IsOn.ToString)
                     If gv_globaldata.GistSettings.GisLive.IsOn Then
-                        Logging.Writelog("If GoGist.GisLiveUpdate: " & GisLiveUpdate.ToString)
+                        Logging.Writelog("If GoGist.GisLiveUpdate")
                         If GisLiveUpdate() Then
                             Logging.Writelog(Boolean.TrueString)
                             Logging.PopLog()
@@ -1053,7 +1053,7 @@ Public Module GoGist
                     ' ok
                 Else
                     MsgBox("Impossibile proseguire l'installazione", _
-                        MsgBoxStyle.Critical + MsgBoxStyle.Question + MsgBoxStyle.SystemModal)
+                        MsgBoxStyle.Critical + MsgBoxStyle.SystemModal)
                     gv_SplashScreen.Close()
                     Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, Nothing)
                 End If

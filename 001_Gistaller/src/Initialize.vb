@@ -558,7 +558,7 @@ Module Initialize
                         ' returned even if a process survived.
                         Exit Do
                     Else
-                        Dim response As MsgBoxResult = MsgBox(p_msg & CType(vbCr, String) & CType(vbLf, String) & "Attendere chiusura manuale applicativi e ripetere ?", MsgBoxStyle.Critical + MsgBoxStyle.Question + MsgBoxStyle.YesNo)
+                        Dim response As MsgBoxResult = MsgBox(p_msg & CType(vbCr, String) & CType(vbLf, String) & "Attendere chiusura manuale applicativi e ripetere ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo)
                         If response = MsgBoxResult.No Then
                             Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, p_msg)
                         End If
@@ -609,7 +609,7 @@ Module Initialize
                     t_serviceon = False
                 End If
                 If t_serviceon Then
-                    Dim response As MsgBoxResult = MsgBox("E' in esecuzione il menu di GIS." & CType(vbCr, String) & CType(vbLf, String) & "Attendere chiusura manuale applicativi e ripetere ?", MsgBoxStyle.Critical + MsgBoxStyle.Question + MsgBoxStyle.YesNo)
+                    Dim response As MsgBoxResult = MsgBox("E' in esecuzione il menu di GIS." & CType(vbCr, String) & CType(vbLf, String) & "Attendere chiusura manuale applicativi e ripetere ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo)
                     If response = MsgBoxResult.No Then
                         Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "E' in esecuzione il menu di GIS.")
                     End If
@@ -674,7 +674,7 @@ Module Initialize
                 Return True
             End If
             Logging.Writelog("read bootparms...")
-            Dim t_bootParms As New System.IO.StreamReader(gv_GlobalData.Paths.Gistaller_P.gistbootinipath)
+            Using t_bootParms As New System.IO.StreamReader(gv_GlobalData.Paths.Gistaller_P.gistbootinipath)
             Do While True
                 Dim RecSeqString As String = t_bootParms.ReadLine()
                 If RecSeqString Is Nothing Then
@@ -759,7 +759,7 @@ Module Initialize
             ' termination functionality
             ' eliminata path del file gisboot.ini e copiato alla reboot
             ' gistpack$ti, gv_GlobalData.Paths.FullpackDir
-            t_bootParms.Close()
+            End Using
             ' Handed over even when no $_FullpackDir line was read; in that case Terminate gets
             ' whatever value Paths already held.
             Terminate.FullpackDir = gv_GlobalData.Paths.FullpackDir

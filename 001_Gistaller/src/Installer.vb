@@ -339,12 +339,12 @@ Module Installer
             Dim iPack As DictionaryEntry
             Dim productpack As s__ProductPacking
             Dim mProductKey As String
-            ' Counts manually selected packs of every module, not only GistAppli. It is passed to
-            ' RunAppliInstaller as the total.
+            ' Counts the manually selected GistAppli packs. It is passed to RunAppliInstaller as the
+            ' total.
             Dim SelectedCounter As Integer = 0
 
-            ' Every pack is added, selected or not. GistClientW packs are installed below without
-            ' checking IsSelectedManual.
+            ' Every pack is added, selected or not. Below, GistClientW packs are installed without
+            ' checking IsSelectedManual only in a GisLive update, which selects nothing.
             For Each iPack In gv_GlobalData.Product.ProductPacks
                 productpack = CType(iPack.Value, s__ProductPacking)
                 ' The padded version comes first, so the SortedList orders packs by version. Plain
@@ -353,7 +353,7 @@ Module Installer
                 ' a duplicate key.
                 mProductKey = CommonFX.CFX_String2PaddedString(productpack.V_product) & "." & iPack.Key.ToString
                 orderedsortlist.Add(mProductKey, productpack)
-                If productpack.IsSelectedManual Then
+                If productpack.IsSelectedManual AndAlso productpack.DllModule = "GistAppli" Then
                     SelectedCounter += 1
                 End If
             Next
@@ -379,8 +379,8 @@ Module Installer
                 WriteLog("productpack.GiornoPack_s:" & productpack2.GiornoPack_s)
                 WriteLog("productpack.DllModule...:" & productpack2.DllModule)
 
-                ' Only GistServer, GistClientW and GistAppli are accepted here. Any other module,
-                ' including GisFileSer, goes to AbEnd.
+                ' Only GistServer, GistClientW, GistAppli and GisFileSer (which has nothing to run
+                ' here) are accepted. Any other module goes to AbEnd.
                 Select Case productpack2.DllModule
 
                     Case "GistServer"
@@ -416,6 +416,10 @@ Module Installer
                     ' Stand-alone client processes are stopped before the install and restarted
                     ' after it. A failed install returns without the restart.
                     Case "GistClientW"
+                        If Not productpack2.IsSelectedManual AndAlso Not gv_GlobalData.GistSettings.GisLive.IsOn Then
+                            WriteLog("non selezionato, skip")
+                            Continue For
+                        End If
                         '>>> Arresto processi stand alone in esecuzione 
                         If Not GistClient.RWORLDHelper.StopGNClient(gv_GlobalData) Then
                             WriteLog(Boolean.FalseString)
@@ -459,7 +463,7 @@ Module Installer
 
                         ' Incremented only for GistAppli packs that are actually installed, so the
                         ' first call receives 1. With 3 selected packs (1 server, 2 appli), the
-                        ' calls get 1 of 3 and 2 of 3.
+                        ' calls get 1 of 2 and 2 of 2.
                         inst_seq += 1
 
                         If Not GistApplicativo.AppliInstaller.RunAppliInstaller(gv_GlobalData, inst_seq, SelectedCounter) Then
@@ -470,6 +474,7 @@ Module Installer
 
                         Application.DoEvents()
 
+                    Case "GisFileSer"
                     Case Else
                         AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "Modulo di installazione sconosciuto: " & productpack2.DllModule)
                 End Select

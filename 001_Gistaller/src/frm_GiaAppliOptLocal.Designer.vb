@@ -125,6 +125,7 @@ Partial Class frm_GiaAppliOptLocal
         '
         'but_Backward
         '
+        Me.but_Backward.CausesValidation = False
         Me.but_Backward.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.but_Backward.Location = New System.Drawing.Point(8, 206)
         Me.but_Backward.Name = "but_Backward"

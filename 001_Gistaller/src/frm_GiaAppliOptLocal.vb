@@ -18,6 +18,9 @@ Public Class frm_GiaAppliOptLocal
     End Sub
 
     Public DefaultFolder As String
+    ' Set by but_Backward before Close, which validates the boxes too, so that their checks let
+    ' the user go back; Load clears it.
+    Dim bNoValidation As Boolean = False
 
     Private Sub but_FolderBrowser_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles but_FolderBrowser.Click
 
@@ -91,6 +94,7 @@ Public Class frm_GiaAppliOptLocal
             ' Backward restores this fixed name and clears the install flag, so nothing from this
             ' step is left marked for installation.
             GlobalVars.gv_GlobalData.ActiveGIS.InfoSiglaToInstall.Nome = "Crea Nuova Sigla"
+            bNoValidation = True
             Me.Close()
 
 
@@ -105,6 +109,7 @@ Public Class frm_GiaAppliOptLocal
         Try
             ' DefaultFolder must be set before the form loads; it is read only here.
             txt_AppDirectory.Text = DefaultFolder
+            bNoValidation = False
             ' The splash refresh timer stays off while this form is open. Closing turns it back on
             ' for every way the form closes.
             GlobalVars.gv_SplashScreen.tmr_Refresh.Enabled = False
@@ -120,6 +125,7 @@ Public Class frm_GiaAppliOptLocal
         Try
 
             Writelog("txt_SiglaInstallazione_Validating")
+            If bNoValidation Then Exit Sub
             ' Trimmed text is written back so later checks and but_Avanti see the same value.
             txt_SiglaInstallazione.Text = txt_SiglaInstallazione.Text.Trim
 
@@ -216,6 +222,7 @@ Public Class frm_GiaAppliOptLocal
     Private Sub txt_AppDirectory_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txt_AppDirectory.Validating
         Try
 
+            If bNoValidation Then Exit Sub
             ' main check
             txt_AppDirectory.Text = txt_AppDirectory.Text.Trim
 

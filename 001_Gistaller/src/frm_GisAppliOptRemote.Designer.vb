@@ -181,6 +181,7 @@ Partial Public Class frm_GisAppliOptRemote
         Me.imgl_Remote.Images.SetKeyName(2, "")
         Me.imgl_Remote.Images.SetKeyName(3, "")
         'but_Backward
+        Me.but_Backward.CausesValidation = False
         Me.but_Backward.FlatStyle = System.Windows.Forms.FlatStyle.System
         Me.but_Backward.Location = New System.Drawing.Point(8, 280)
         Me.but_Backward.Name = "but_Backward"

@@ -48,6 +48,7 @@ Partial Public Class frm_GisAppliOptRemote
             txt_NomeIPServer.Text = NomeIPServer
             txt_gisRootPath.Text = GisAppliRootPath
             txt_AcuPortNo.Text = AcuPort
+            bNoValidation = False
 
 		Catch ex As Exception
 
@@ -64,8 +65,8 @@ Partial Public Class frm_GisAppliOptRemote
             ' button sets it True.
             gv_GlobalData.UIforms.GistallerCanInstall = False
             gv_GlobalData.ActiveGIS.InfoSiglaToInstall.Nome = "Crea Nuova Sigla"
-            ' Set before Close so the port and server Validating handlers skip their checks,
-            ' letting the user go back even when one of those fields holds an invalid value.
+            ' Set before Close so the Validating handlers skip their checks, letting the user go
+            ' back even when a field holds an invalid value. Load clears it.
             bNoValidation = True
             Me.Close()
         Catch ex As Exception
@@ -138,7 +139,7 @@ Partial Public Class frm_GisAppliOptRemote
             If gv_GlobalData.UIforms.NomeIpServer.IndexOfAny(" <>".ToCharArray) >= 0 Then
                 MsgBox("Nome/IP server errato", MsgBoxStyle.Exclamation, "GIS")
                 e.Cancel = True
-                txt_AcuPortNo.Text = "16001"
+                txt_NomeIPServer.Text = NomeIPServer
                 Exit Sub
             Else
                 e.Cancel = False
@@ -152,6 +153,7 @@ Partial Public Class frm_GisAppliOptRemote
         Try
 
             Logging.Writelog("txt_Sigla_Validating")
+            If bNoValidation Then Exit Sub
 
             txt_Sigla.Text = txt_Sigla.Text.Trim
 

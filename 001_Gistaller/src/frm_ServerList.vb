@@ -27,7 +27,7 @@ Public Class frm_ServerList
         Me.txt_ServerIP.Text = String.Empty
         Me.txt_ServerName.Text = String.Empty
 
-      ElseIf IsNumeric(GlobalVars.gv_frmSelector.m_SelectedServer.Substring(0, 2)) Then
+      ElseIf IsNumeric(Strings.Left(GlobalVars.gv_frmSelector.m_SelectedServer, 2)) Then
 
         Me.txt_ServerIP.Text = GlobalVars.gv_frmSelector.m_SelectedServer
 

@@ -9,8 +9,15 @@ Public Class InstallTests
     <Fact>
     Public Sub Installa_OnALocalSigla_InstallsAndRecordsTheVersion_TheNextRunHasNothingLeft()
         Dim run As New GistallerRun()
+        ' beside GiDesk, a client pack of the installed version (not ticked) and a GisFileSer pack
+        File.AppendAllText(Path.Combine(run.Sample, "installer", "gistlprobase.ini"),
+                           "[GiTools]" & vbLf & "BundleDesc=GIS Desktop" & vbLf & "SubProdotto=GIDESK" & vbLf & "DllModule=GistClientW" & vbLf & "V_product=2021.01.1.0" & vbLf &
+                           "[GisFile]" & vbLf & "BundleDesc=GIS Desktop" & vbLf & "SubProdotto=GIDESK" & vbLf & "DllModule=GisFileSer" & vbLf & "V_product=2021.01.1.0" & vbLf)
+        Directory.CreateDirectory(Path.Combine(run.Sample, "installer", "GiTools"))
+        run.WriteFile(Path.Combine("installer", "GiTools", "gitools.txt"), String.Empty)
         Assert.Equal(0, run.Run({Starter}, "while not oK", GistallerRun.ClickSelector(72, 100), GistallerRun.Click("&Installa >")))
         Assert.True(File.Exists(Path.Combine(run.Sample, "gidesk", "gidesk.txt")))
+        Assert.False(File.Exists(Path.Combine(run.Sample, "gidesk", "gitools.txt")))
         Assert.Contains("GiDeskVersion=2021.04.1.0", File.ReadAllText(Path.Combine(run.Sample, "gidesk", "installazioni.ini")))
         Assert.Matches("ClientInstaller.RunInstall: GiDesk 2021.04.1.0[\s\S]*AbEnd, code: 0", run.Log)
 
@@ -63,6 +70,7 @@ Public Class InstallTests
         Assert.Equal(0, run.Run({Starter}, String.Empty))
         Assert.Contains("GiDeskVersion=2021.04.1.0", File.ReadAllText(Path.Combine(run.Sample, "gidesk", "installazioni.ini")))
         Assert.DoesNotContain("while not oK", run.Log)
+        Assert.Matches("If GoGist.GisLiveUpdate\s[\s\S]*GisLiveUpdate_NonInteractive", run.Log)
 
         Dim packs As String = Path.Combine(run.Sample, "installer", "gistlprobase.ini")
         File.WriteAllText(packs, File.ReadAllText(packs).Replace("DllModule=GistClientW", "DllModule=Ignoto"))

@@ -44,14 +44,14 @@ Public Class ServerRulesTests
     End Sub
 
     <Fact>
-    Public Sub ProductComparer_SortsVersionsAndDates_BothWays_AndTheNameColumnNot()
+    Public Sub ProductComparer_SortsVersionsAndDates_BothWays_AndTheNameColumnAToZ()
         Dim older As New ListViewItem({"B", "2020.10.1.0", "2020.01.0.0", "2020-11-20"})
         Dim newer As New ListViewItem({"A", "2021.04.1.0", "2021.01.0.0", "2021-04-15"})
         For Each col As Integer In {1, 2, 3}
             Assert.Equal(-1, New FormHelper.lvwProductComparer(col, FormHelper.e__SortMode.Az).Compare(older, newer))
             Assert.Equal(1, New FormHelper.lvwProductComparer(col, FormHelper.e__SortMode.Za).Compare(older, newer))
         Next
-        Assert.Equal(0, New FormHelper.lvwProductComparer(0, FormHelper.e__SortMode.Za).Compare(older, newer))
+        Assert.Equal(1, New FormHelper.lvwProductComparer(0, FormHelper.e__SortMode.Za).Compare(older, newer))
     End Sub
 
     <Fact>
@@ -83,11 +83,47 @@ Public Class ServerRulesTests
         Assert.Equal({"2021.04.1.0", "2021.01.1.0"}, ListedVersions())
     End Sub
 
-    Private Function ListedVersions() As String()
-        Dim checked As New Hashtable
+    Private Function ListedVersions(Optional ByVal p_checked As Hashtable = Nothing) As String()
+        Dim checked As Hashtable = If(p_checked, New Hashtable)
         Assert.True(FormHelper.ListViewPro_BuildList(checked))
         Return (From item As ListViewItem In GlobalVars.gv_frmSelector.lvw_Products.Items Select item.SubItems(1).Text).ToArray()
     End Function
+
+    <Fact>
+    Public Sub BuildList_InMaintenance_ListsEveryPack_AndTagsEachAutoItemWithItsOwnPack()
+        m_data.Modes.GistallerType = e__GistallerType.GistallerForMaint
+        m_data.Product.GistallerProduct = e__GistallerProduct.GiDesk
+        m_data.Product.ProductPacks("$AA_installatore_|GiDesk|2021.04.1.0") = Pack("2021.04.1.0", "[2021.01.0.0]")
+        Dim tools As s__ProductPacking = Pack("2021.02.1.0", "[2021.01.0.0]")
+        tools.ListaAutoListViewItem("extra") = New s__AutoListViewItem With {.Desc = "Extra", .Versione = "1.0.0.0", .InstallManager = "extra"}
+        m_data.Product.ProductPacks("$AA_installatore_|GiTools|2021.02.1.0") = tools
+        m_data.Product.ProductPfxKey = String.Empty
+        m_data.Product.SubProdottoInstaller = "GIDESK"
+        m_data.ActiveGIS.InfoSiglaToInstall = New s__InfoSiglaInstallazione With {.Nome = "DEMO", .V_Installata = Installed("2021.02.1.0")}
+        Dim checked As New Hashtable
+        Assert.Equal({"1.0.0.0", "2021.02.1.0", "2021.04.1.0"}, ListedVersions(checked).OrderBy(Function(v) v))
+        Dim result As Boolean
+        GistallerRun.AnsweringBoxes(Sub() result = FormHelper.ListViewPro_CheckItems(checked))
+        Assert.True(result)
+    End Sub
+
+    <Fact>
+    Public Sub ServerChoice_ALocalSetupOrALocalServerPack_KeepsThisPC()
+        m_data.SetupInfos.BTECHISLOCAL = True
+        m_data.UIforms.cbxServerProgramUpdateOn = True
+        With GlobalVars.gv_frmSelector.cbx_Computer
+            .Items.Clear()
+            .Items.Add("SRV1")
+            .SelectedIndex = 0
+        End With
+        Assert.True(FormHelper.Select_ServerToConnect())
+        Assert.True(m_data.Modes.UseLocalInstaller)
+
+        ' the Seleziona button refills the combo of a server pack with its events off
+        m_data.Modes.UseLocalInstaller = True
+        Assert.True(FormHelper.UpdateServerCombo("giserver"))
+        Assert.Equal("(LOCALE: solo per questo pc)", GlobalVars.gv_frmSelector.cbx_Computer.SelectedItem)
+    End Sub
 
     <Fact>
     Public Sub AutoItem_ForAnUnsupportedOSStaysOff_OthersJoinTheirInstallGroup()
@@ -160,13 +196,16 @@ Public Class ServerRulesTests
                 Assert.False(Validated(dialog, dialog.txt_AcuPortNo, bad), bad)
                 Assert.Equal("16001", dialog.txt_AcuPortNo.Text)
             Next
+            dialog.txt_AcuPortNo.Text = "16002"
             For Each bad As String In {"", "srv 1"}
                 Assert.False(Validated(dialog, dialog.txt_NomeIPServer, bad), bad)
             Next
+            Assert.Equal("16002", dialog.txt_AcuPortNo.Text)
+            Assert.Equal(dialog.NomeIPServer, dialog.txt_NomeIPServer.Text)
             dialog.txt_NomeIPServer.Text = "SRV1"
             Assert.False(Validated(dialog, dialog.txt_Sigla, "a'b"))
             Assert.True(Validated(dialog, dialog.txt_Sigla, "NUOVA"))
-            Assert.Equal(16001, m_data.Ini.GISacuini.PortaAthin)
+            Assert.Equal(16002, m_data.Ini.GISacuini.PortaAthin)
         Finally
             dialog.Hide()
         End Try

@@ -40,6 +40,11 @@ Public Class ServerTests
             GistallerRun.ThenEsciYes(GistallerRun.ClickSelector(535, 35), list & "282 309 click 1", "key Return",
                   list & "60 40 click 1", list & "282 339 click 1", Seleziona)))
         Assert.Matches("GetPCList: 1[\s\S]*server selezionato: 127\.0\.0\.2[\s\S]*treeAdd: ALFA", run.Log)
+
+        ' Esci leaves the list without a server
+        run = NoWizardRun()
+        Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", GistallerRun.ThenEsciYes(GistallerRun.ClickSelector(535, 35), GistallerRun.Click("Esci"))))
+        Assert.Matches("but_NetBrowser_Click[\s\S]*but_Exit_Click", run.Log)
     End Sub
 
     <Fact>
@@ -95,6 +100,14 @@ Public Class ServerTests
         run = NoMinimumRun()
         Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", GistallerRun.ThenEsciYes(NewSiglaSteps(True).Concat({"key alt+d"}).ToArray())))
         Assert.Matches("server selezionato: SRV1[\s\S]*Interactive, siglanuova[\s\S]*txt_Sigla_Validating[\s\S]*while not oK", run.Log)
+
+        ' Dietro with the name box of either dialog still holding its placeholder
+        For Each onServer As Boolean In {False, True}
+            run = NoMinimumRun()
+            Dim placeholder As String() = NewSiglaSteps(onServer).Where(Function(s) s <> "type NUOVA").ToArray()
+            Assert.Equal(GistallerRun.UserCancelCode, run.Run({Starter}, "while not oK", GistallerRun.ThenEsciYes(placeholder.Concat({GistallerRun.Click("< &Dietro")}).ToArray())))
+            Assert.Matches("Interactive, siglanuova[\s\S]*while not oK", run.Log)
+        Next
     End Sub
 
     <Fact>
