@@ -9,15 +9,8 @@ Public Class InstallTests
     <Fact>
     Public Sub Installa_OnALocalSigla_InstallsAndRecordsTheVersion_TheNextRunHasNothingLeft()
         Dim run As New GistallerRun()
-        ' beside GiDesk, a client pack of the installed version (not ticked) and a GisFileSer pack
-        File.AppendAllText(Path.Combine(run.Sample, "installer", "gistlprobase.ini"),
-                           "[GiTools]" & vbLf & "BundleDesc=GIS Desktop" & vbLf & "SubProdotto=GIDESK" & vbLf & "DllModule=GistClientW" & vbLf & "V_product=2021.01.1.0" & vbLf &
-                           "[GisFile]" & vbLf & "BundleDesc=GIS Desktop" & vbLf & "SubProdotto=GIDESK" & vbLf & "DllModule=GisFileSer" & vbLf & "V_product=2021.01.1.0" & vbLf)
-        Directory.CreateDirectory(Path.Combine(run.Sample, "installer", "GiTools"))
-        run.WriteFile(Path.Combine("installer", "GiTools", "gitools.txt"), String.Empty)
         Assert.Equal(0, run.Run({Starter}, "while not oK", GistallerRun.ClickSelector(72, 100), GistallerRun.Click("&Installa >")))
         Assert.True(File.Exists(Path.Combine(run.Sample, "gidesk", "gidesk.txt")))
-        Assert.False(File.Exists(Path.Combine(run.Sample, "gidesk", "gitools.txt")))
         Assert.Contains("GiDeskVersion=2021.04.1.0", File.ReadAllText(Path.Combine(run.Sample, "gidesk", "installazioni.ini")))
         Assert.Matches("ClientInstaller.RunInstall: GiDesk 2021.04.1.0[\s\S]*AbEnd, code: 0", run.Log)
 
@@ -145,9 +138,16 @@ Public Class InstallTests
         Assert.Contains("GistUserLocks_GetSet " & demo & ": rossi", run.Log)
         Assert.False(File.Exists(Path.Combine(demo, "giscont.txt")))
 
+        ' the sigla's packs hold a client pack (not ticked) and a GisFileSer pack too
         File.Delete(Path.Combine(demo, "rossi.lck"))
+        File.AppendAllText(Path.Combine(run.Sample, "gidesk", "gistlproserver.ini"),
+                           "[DEMO_GiTools]" & vbLf & "Name=GiTools" & vbLf & "SubProdotto=GIDESK" & vbLf & "DllModule=GistClientW" & vbLf & "V_product=2021.01.1.0" & vbLf &
+                           "[DEMO_GisFile]" & vbLf & "SubProdotto=GIDESK" & vbLf & "DllModule=GisFileSer" & vbLf & "V_product=2021.01.1.0" & vbLf)
+        Directory.CreateDirectory(Path.Combine(run.Sample, "installer", "GiTools"))
+        run.WriteFile(Path.Combine("installer", "GiTools", "gitools.txt"), String.Empty)
         Assert.Equal(0, run.Run({Starter}, "while not oK", install, "sleep 2", GistallerRun.Click("Yes")))
         Assert.True(File.Exists(Path.Combine(demo, "giscont.txt")))
+        Assert.False(File.Exists(Path.Combine(run.Sample, "gidesk", "gitools.txt")))
         Assert.Contains("[DEMO_GisCont]", File.ReadAllText(Path.Combine(run.Sample, "gidesk", "gistlproserver.ini")))
     End Sub
 
