@@ -632,8 +632,8 @@ Partial Module FormHelper
             Select Case gv_GlobalData.SetupInfos.PreReqMode
                 Case Enums.e__PreReqMode.AutoDownload_File
                     With gv_frmSelector
-                        ' Index 1 needs at least two items in the combo box.
-                        .cbx_Computer.SelectedIndex = 1
+                        ' Index 1 is taken only when the combo box holds it.
+                        If .cbx_Computer.Items.Count > 1 Then .cbx_Computer.SelectedIndex = 1
                         .cbx_Computer.Enabled = False
                         .but_NetBrowser.Enabled = False
                         .but_Seleziona.Enabled = True
@@ -653,7 +653,7 @@ Partial Module FormHelper
             ' as AutoDownload_File.
             If gv_GlobalData.SetupInfos.BTECHISLOCAL Then
                 With gv_frmSelector
-                    .cbx_Computer.SelectedIndex = 1
+                    If .cbx_Computer.Items.Count > 1 Then .cbx_Computer.SelectedIndex = 1
                     .cbx_Computer.Enabled = False
                     .but_NetBrowser.Enabled = False
                     .but_Seleziona.Enabled = True

@@ -29,6 +29,7 @@ Public Class SelectorTests
     <InlineData("no runtime", "(GoGist).Starting_WizardServerOnly")>
     <InlineData("multi first", "(GoGist).Starting_WizardMultInstallerFirst")>
     <InlineData("multi next", "(GoGist).Starting_WizardMultInstallerNext")>
+    <InlineData("prerequisites download", "PreReqMode: AutoDownload_File")>
     Public Sub SampleData_RoutesToEachStarter_WhichShowsItsSelector(ByVal p_input As String, ByVal p_starter As String)
         Dim run As New GistallerRun()
         Select Case p_input
@@ -40,6 +41,9 @@ Public Class SelectorTests
                 Directory.CreateDirectory(Path.Combine(run.Sample, "cobol", "900", "acuconnect"))
                 run.WriteFile(Path.Combine("cobol", "900", "acuconnect", "alias.ini"), String.Empty)
                 run.WriteFile(Path.Combine("installer", "GistSettings.ini"), "[MultInstaller]" & vbLf & "IsOn=1" & vbLf & "IsFirstRun=1" & vbLf)
+            Case "prerequisites download"
+                Dim boot As String = Path.Combine(run.Sample, "installer", "gisboot.ini")
+                File.WriteAllText(boot, File.ReadAllText(boot).Replace("$_PREREQmode=0", "$_PREREQmode=1"))
             Case "multi next"
                 run.WriteFile(Path.Combine("cobol", "900", "bin", "wrun32.alc"), String.Empty)
                 run.WriteFile(Path.Combine("installer", "gistlproappli.ini"), AppliPacks)
