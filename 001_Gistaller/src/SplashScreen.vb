@@ -1,6 +1,6 @@
-Public Class Stationery
+Public Class SplashScreen
 
-    Private Sub Stationery_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub SplashScreen_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' Replaces the designer's 500 ms interval with 1000 ms and starts the timer.
             Me.tmr_Refresh.Interval = 1000

@@ -1,4 +1,4 @@
-Partial Public Class Stationery
+Partial Public Class SplashScreen
     Inherits System.Windows.Forms.Form
 
     Public Sub New()
@@ -28,14 +28,14 @@ Partial Public Class Stationery
     Friend WithEvents tmr_Refresh As System.Windows.Forms.Timer
     <System.Diagnostics.DebuggerStepThrough()> Public Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
-        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(Stationery))
+        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(SplashScreen))
         Me.tmr_Refresh = New System.Windows.Forms.Timer(Me.components)
         '
         'tmr_Refresh
         '
         Me.tmr_Refresh.Interval = 500
         '
-        'Stationery
+        'SplashScreen
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 14)
         Me.BackgroundImage = CType(resources.GetObject("$this.BackgroundImage"), System.Drawing.Image)
@@ -45,7 +45,7 @@ Partial Public Class Stationery
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MaximizeBox = False
         Me.MinimizeBox = False
-        Me.Name = "Stationery"
+        Me.Name = "SplashScreen"
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "GIS STUDIO"
