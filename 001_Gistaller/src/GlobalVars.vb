@@ -6,7 +6,7 @@ Public Module GlobalVars
 	Public gv_frmStarting As New frm_Starting
 	Public gv_frmSelector As New frm_Selector
 	Public gv_frmGisAppliOptRemote As New frm_GisAppliOptRemote
-	Public gv_frmGisAppliOpLocal As New frm_GiaAppliOptLocal
+	Public gv_frmGisAppliOptLocal As New frm_GisAppliOptLocal
 	Public gv_About As New frm_About
 	Public gv_GlobalData As New GistCore.GlobalData
 End Module

@@ -271,8 +271,8 @@ Public Module GoGist
                         gv_globaldata.UIforms.IsNewInstallationSelected = True
 
                         Dim default_Folder As String = Fx_ComposeAPdir(gv_globaldata)
-                        gv_frmGisAppliOpLocal.DefaultFolder = default_Folder
-                        gv_frmGisAppliOpLocal.ShowDialog()
+                        gv_frmGisAppliOptLocal.DefaultFolder = default_Folder
+                        gv_frmGisAppliOptLocal.ShowDialog()
 
                     Else
                         Logging.Writelog("Interactive, sigla esistente:" & _
@@ -597,8 +597,8 @@ Public Module GoGist
                             Case True
                                 gv_globaldata.UIforms.IsNewInstallationSelected = True
                                 Dim default_Folder As String = Fx_ComposeAPdir(gv_globaldata)
-                                gv_frmGisAppliOpLocal.DefaultFolder = default_Folder
-                                gv_frmGisAppliOpLocal.ShowDialog()
+                                gv_frmGisAppliOptLocal.DefaultFolder = default_Folder
+                                gv_frmGisAppliOptLocal.ShowDialog()
 
                             Case Else
                         End Select
@@ -874,8 +874,8 @@ Public Module GoGist
                             Case True
                                 gv_GlobalData.UIforms.IsNewInstallationSelected = True
                                 Dim default_Folder As String = Fx_ComposeAPdir(gv_GlobalData)
-                                gv_frmGisAppliOpLocal.DefaultFolder = default_Folder
-                                gv_frmGisAppliOpLocal.ShowDialog()
+                                gv_frmGisAppliOptLocal.DefaultFolder = default_Folder
+                                gv_frmGisAppliOptLocal.ShowDialog()
                             Case Else
                                 ' NOP
                         End Select

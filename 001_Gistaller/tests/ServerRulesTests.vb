@@ -168,7 +168,7 @@ Public Class ServerRulesTests
     <Fact>
     Public Sub NewLocalSiglaDialog_RefusesBadNamesAndFolders()
         m_data.ActiveGIS.Installazioni("DEMO") = New s__Installation_SiglaIni With {.Sigla = "DEMO"}
-        Dim dialog As frm_GiaAppliOptLocal = GlobalVars.gv_frmGisAppliOpLocal
+        Dim dialog As frm_GisAppliOptLocal = GlobalVars.gv_frmGisAppliOptLocal
         dialog.Show()
         Try
             dialog.txt_AppDirectory.Text = "/tmp/sigle/nuova"

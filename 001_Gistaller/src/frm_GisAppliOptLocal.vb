@@ -7,7 +7,7 @@ Imports System.Collections
 ''' Wizard step for a local installation. Only but_Avanti sets GistallerCanInstall to True;
 ''' but_Backward sets it to False.
 ''' </summary>
-Public Class frm_GiaAppliOptLocal
+Public Class frm_GisAppliOptLocal
 
     Public Sub New()
         MyBase.New()
@@ -105,7 +105,7 @@ Public Class frm_GiaAppliOptLocal
         End Try
     End Sub
 
-    Private Sub frm_GiaAppliOptLocal_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frm_GisAppliOptLocal_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' DefaultFolder must be set before the form loads; it is read only here.
             txt_AppDirectory.Text = DefaultFolder
@@ -281,7 +281,7 @@ Public Class frm_GiaAppliOptLocal
         End Try
     End Sub
 
-    Private Sub frm_GiaAppliOptLocal_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
+    Private Sub frm_GisAppliOptLocal_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles MyBase.Closing
         Try
             GlobalVars.gv_SplashScreen.tmr_Refresh.Enabled = True
 

@@ -1,4 +1,4 @@
-Partial Class frm_GiaAppliOptLocal
+Partial Class frm_GisAppliOptLocal
     Inherits System.Windows.Forms.Form
 
     'Form overrides dispose to clean up the component list.
@@ -31,7 +31,7 @@ Partial Class frm_GiaAppliOptLocal
     Friend WithEvents but_FolderBrowser As System.Windows.Forms.Button
     Friend WithEvents txt_SiglaInstallazione As System.Windows.Forms.TextBox
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frm_GiaAppliOptLocal))
+        Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frm_GisAppliOptLocal))
         Me.fbd_Directory = New System.Windows.Forms.FolderBrowserDialog
         Me.GroupBox3 = New System.Windows.Forms.GroupBox
         Me.txt_AppDirectory = New System.Windows.Forms.TextBox
@@ -174,7 +174,7 @@ Partial Class frm_GiaAppliOptLocal
         Me.txt_Comment.TabStop = False
         Me.txt_Comment.Text = "Configurazione installazione locale"
         '
-        'frm_GiaAppliOptLocal
+        'frm_GisAppliOptLocal
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(6, 15)
         Me.ClientSize = New System.Drawing.Size(352, 235)
@@ -189,7 +189,7 @@ Partial Class frm_GiaAppliOptLocal
         Me.Icon = CType(resources.GetObject("$this.Icon"), System.Drawing.Icon)
         Me.MaximizeBox = False
         Me.MinimizeBox = False
-        Me.Name = "frm_GiaAppliOptLocal"
+        Me.Name = "frm_GisAppliOptLocal"
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
         Me.Text = "GIS"
