@@ -149,7 +149,7 @@ Partial Module FormHelper
         ' pack that SupportFx.Fx_IsInstallRequired reports as needed. It leaves the list inside
         ' BeginUpdate; EndUpdate is called only in ListViewPro_CheckItems, which must follow.
         Try : Logging.PushLog() : Logging.Writelog("ListViewPro_BuildList()")
-            gv_GlobalData.UIforms.DependecyReport = String.Empty
+            gv_GlobalData.UIforms.DependencyReport = String.Empty
             ' While this is False, ItemCheck in the default mode stores each new check without
             ' asking. The checks set by ListViewPro_CheckItems therefore raise no confirmations.
             ' ListViewPro_CheckItems sets it back to True at its end.
@@ -198,11 +198,11 @@ Partial Module FormHelper
                     If SupportFx.Fx_IsInstallRequired(t_installedversion _
                                                       , t_choise.x_pack _
                                                       , t_cumulatepackaging _
-                                                      , gv_GlobalData.UIforms.DependecyReport) Then
+                                                      , gv_GlobalData.UIforms.DependencyReport) Then
 
                         If t_choise.x_pack.ContainerIsFolderGisUpdates Then
                             Logging.Writelog("SI ma è nello storico, add checked impossibile per: " & t_choise.x_item.Tag.ToString)
-                            gv_GlobalData.UIforms.DependecyReport &=
+                            gv_GlobalData.UIforms.DependencyReport &=
                                 ControlChars.NewLine &
                                 "La versione " & t_choise.x_pack.V_product & " non è presente nell'installatore per cui non è selezionabile." &
                                 ControlChars.NewLine
@@ -452,7 +452,7 @@ Partial Module FormHelper
 
                 ' Packs found only in the update history folder can never be checked or unchecked
                 ' by the user. ListViewPro_BuildList also leaves them unchecked and notes them in
-                ' DependecyReport.
+                ' DependencyReport.
                 If t_productPack.ContainerIsFolderGisUpdates Then
                     MsgBox("La versione selezionata non è presente nell'installatore.", MsgBoxStyle.Exclamation)
                     t_productPack.IsSelectedManual = t_productPack.IsSelectedAutoConfigure

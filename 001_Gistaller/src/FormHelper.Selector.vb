@@ -63,7 +63,7 @@ Partial Module FormHelper
             GlobalVars.gv_frmSelector.tvw_Sigle.Enabled = True
 
             ' A pack named "giserver", for example, gives the instance id "P.giserver".
-            Terminate.IstanceId = "P." & t_packing.Name
+            Terminate.InstanceId = "P." & t_packing.Name
 
             ' Select Case on a String compares binary under the default Option Compare, so these
             ' names are case-sensitive: "GiServer" would fall to Case Else and be treated as an

@@ -344,19 +344,19 @@ Public Module GoGist
 
             Logging.Writelog("n. sigle del server: " & gv_globaldata.ActiveGIS.SigleDelServer.Count.ToString)
             ' Test su numero sigle:
-            Dim count_sighe_of_server As Integer
+            Dim count_sigle_of_server As Integer
             ' SigleDelServer also holds the "create new" placeholder, which is not a real sigla.
             ' For example, keys {placeholder, A, B} give 3 - 1 = 2 and take the Case Else branch.
             If gv_globaldata.ActiveGIS.SigleDelServer.ContainsKey(Storage.m_CreaNuovaSigla) Then
-                count_sighe_of_server = gv_globaldata.ActiveGIS.SigleDelServer.Count - 1
+                count_sigle_of_server = gv_globaldata.ActiveGIS.SigleDelServer.Count - 1
             Else
-                count_sighe_of_server = CInt(gv_globaldata.ActiveGIS.SigleDelServer.Count)
+                count_sigle_of_server = CInt(gv_globaldata.ActiveGIS.SigleDelServer.Count)
             End If
 
-            Logging.Writelog("n. sigle del server normalizzato: " & count_sighe_of_server.ToString)
+            Logging.Writelog("n. sigle del server normalizzato: " & count_sigle_of_server.ToString)
             ' 0 means a new installation only, 1 means a single existing sigla, and 2 or more lets
             ' the user pick among several.
-            Select Case count_sighe_of_server
+            Select Case count_sigle_of_server
                 Case 0
                     ' NUOVA INSTALLAZIONE
                     Select Case gv_globaldata.Modes.GistallerType
@@ -684,14 +684,14 @@ Public Module GoGist
             Logging.Writelog("n. sigle del server: " & gv_globaldata.ActiveGIS.SigleDelServer.Count.ToString)
             ' This normalised count is only logged here; the sigla is auto-selected whatever the
             ' count.
-            Dim count_sighe_of_server As Integer
+            Dim count_sigle_of_server As Integer
             If gv_globaldata.ActiveGIS.SigleDelServer.ContainsKey(Storage.m_CreaNuovaSigla) Then
-                count_sighe_of_server = gv_globaldata.ActiveGIS.SigleDelServer.Count - 1
+                count_sigle_of_server = gv_globaldata.ActiveGIS.SigleDelServer.Count - 1
             Else
-                count_sighe_of_server = CInt(gv_globaldata.ActiveGIS.SigleDelServer.Count)
+                count_sigle_of_server = CInt(gv_globaldata.ActiveGIS.SigleDelServer.Count)
             End If
 
-            Logging.Writelog("n. sigle del server normalizzato: " & count_sighe_of_server.ToString)
+            Logging.Writelog("n. sigle del server normalizzato: " & count_sigle_of_server.ToString)
 
             If AutoSelectSigla(Nothing, gv_frmSelector.tvw_Sigle, False) = False Then
                 ResetWizardMode()

@@ -34,7 +34,7 @@ Partial Public Class frm_GisAppliOptRemote
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents imgl_Remote As System.Windows.Forms.ImageList
     Friend WithEvents but_Backward As System.Windows.Forms.Button
-    Friend WithEvents but_Foreward As System.Windows.Forms.Button
+    Friend WithEvents but_Forward As System.Windows.Forms.Button
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frm_GisAppliOptRemote))
@@ -53,7 +53,7 @@ Partial Public Class frm_GisAppliOptRemote
         Me.Label4 = New System.Windows.Forms.Label()
         Me.imgl_Remote = New System.Windows.Forms.ImageList(Me.components)
         Me.but_Backward = New System.Windows.Forms.Button()
-        Me.but_Foreward = New System.Windows.Forms.Button()
+        Me.but_Forward = New System.Windows.Forms.Button()
         Me.Panel1.SuspendLayout()
         Me.GroupBox2.SuspendLayout()
         Me.GroupBox3.SuspendLayout()
@@ -188,18 +188,18 @@ Partial Public Class frm_GisAppliOptRemote
         Me.but_Backward.Size = New System.Drawing.Size(72, 24)
         Me.but_Backward.TabIndex = 17
         Me.but_Backward.Text = "< &Dietro"
-        'but_Foreward
-        Me.but_Foreward.FlatStyle = System.Windows.Forms.FlatStyle.System
-        Me.but_Foreward.Location = New System.Drawing.Point(336, 280)
-        Me.but_Foreward.Name = "but_Foreward"
-        Me.but_Foreward.Size = New System.Drawing.Size(72, 24)
-        Me.but_Foreward.TabIndex = 16
-        Me.but_Foreward.Text = "&Installa >"
+        'but_Forward
+        Me.but_Forward.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.but_Forward.Location = New System.Drawing.Point(336, 280)
+        Me.but_Forward.Name = "but_Forward"
+        Me.but_Forward.Size = New System.Drawing.Size(72, 24)
+        Me.but_Forward.TabIndex = 16
+        Me.but_Forward.Text = "&Installa >"
         'frm_GisAppliOptRemote
         Me.AutoScaleBaseSize = New System.Drawing.Size(6, 15)
         Me.ClientSize = New System.Drawing.Size(418, 315)
         Me.Controls.Add(Me.but_Backward)
-        Me.Controls.Add(Me.but_Foreward)
+        Me.Controls.Add(Me.but_Forward)
         Me.Controls.Add(Me.GroupBox4)
         Me.Controls.Add(Me.GroupBox3)
         Me.Controls.Add(Me.GroupBox2)

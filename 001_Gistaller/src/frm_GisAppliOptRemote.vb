@@ -75,7 +75,7 @@ Partial Public Class frm_GisAppliOptRemote
 
     End Sub
 
-    Private Sub but_Foreward_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles but_Foreward.Click
+    Private Sub but_Forward_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles but_Forward.Click
 
         Try
             gv_GlobalData.ActiveGIS.InfoSiglaToInstall.Nome = txt_Sigla.Text.Trim

@@ -506,11 +506,11 @@ Public Class frm_Selector
         While enumServer.MoveNext()
           ' Each value is expected as "name@text". A value without '@' makes index 1 throw into
           ' the Catch.
-          Dim parvaluez As String() = enumServer.Value.ToString.Split("@"c)
+          Dim parvalues As String() = enumServer.Value.ToString.Split("@"c)
           ' The name is lowercased and padded to 17 characters so the second field lines up.
           ' Example: "Host1@abc" becomes "host1", 12 spaces, then "abc". Longer names are not
           ' cut.
-          .lbx_ServerList.Items.Add((parvaluez(0).ToLower).PadRight(17, " "c) & parvaluez(1))
+          .lbx_ServerList.Items.Add((parvalues(0).ToLower).PadRight(17, " "c) & parvalues(1))
         End While
 
         .TopMost = True
@@ -724,12 +724,12 @@ Public Class frm_Selector
       Me.WindowState = System.Windows.Forms.FormWindowState.Minimized   ' gestione finestre multiple correlate
 
       ' Report sulla consistenza dell'ambiente ------------
-      Dim s_InfoSege As String = FormHelper.Set_AdminReport()
+      Dim s_AdminReport As String = FormHelper.Set_AdminReport()
 
       gv_frm_ShowInfo = New frm_ShowInfo
       With gv_frm_ShowInfo
         ' The environment report and the dependency report are joined with CR LF.
-        .rtb_Text.Text = s_InfoSege & ChrW(13) & ChrW(10) & GV_GlobalData.UIforms.DependecyReport
+        .rtb_Text.Text = s_AdminReport & ChrW(13) & ChrW(10) & GV_GlobalData.UIforms.DependencyReport
         .TopMost = True
 
         .Activate()

@@ -80,7 +80,7 @@ Namespace Global.GistCore
             Public LimitSiglaName15 As Boolean
             Public cbxServerProgramUpdateOn As Boolean
             Public NomeIpServer As String = String.Empty
-            Public DependecyReport As String = String.Empty
+            Public DependencyReport As String = String.Empty
             Public ServerNameHistoryCount As Integer
             Public ServerNameHistory As New List(Of String)
             Public SelectedGroups As New Dictionary(Of String, Boolean)

@@ -13,7 +13,7 @@ Namespace Global.GistCore
         Public DebugLevel As e__DebugLevel
         Public UserCancel As Boolean
         Public FullpackDir As String = String.Empty
-        Public IstanceId As String = String.Empty
+        Public InstanceId As String = String.Empty
 
         Public Function GetTraceInfos(ByVal ex As Exception) As String
             If ex Is Nothing Then Return String.Empty
