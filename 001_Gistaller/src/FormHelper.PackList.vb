@@ -68,7 +68,7 @@ Partial Module FormHelper
             If m_OnlyInstPackMode And m_SameYearPackMode Then ' Seleziona una produzione di uno specifico anno
                 Logging.Writelog("if #1")
                 Logging.Writelog("casem_SameYearPack ")
-                Dim t_pkeytok() As String = CType(t_productpack.V_product, String).Split("."c)
+                Dim t_pkeytok() As String = t_productpack.V_product.Split("."c)
                 Logging.Writelog("equal ?: " & t_pkeytok(0) & " " & m_SameYear.ToString())
                 t_canadd = t_canadd And Convert.ToInt32(t_pkeytok(0)) = m_SameYear
 
@@ -81,7 +81,7 @@ Partial Module FormHelper
             ElseIf Not m_OnlyInstPackMode And m_SameYearPackMode Then ' Seleziona produzioni dello stesso anno del pack
                 Logging.Writelog("if #3")
                 Logging.Writelog("casem_SameYearPack ")
-                Dim t_pkeytok() As String = CType(t_productpack.V_product, String).Split("."c)
+                Dim t_pkeytok() As String = t_productpack.V_product.Split("."c)
                 Logging.Writelog("equal ?: " & t_pkeytok(0) & " " & m_SameYear.ToString())
                 t_canadd = t_canadd And Convert.ToInt32(t_pkeytok(0)) = m_SameYear
 
@@ -120,7 +120,7 @@ Partial Module FormHelper
                     .SubItems.Add(t_productpack.GiornoPack_s)
                     ' The tag holds the ProductPacks key. ListViewPro_CheckItems and
                     ' ListViewPro_ItemCheck use it to find the pack again.
-                    .Tag = CType(t_propkey, String)
+                    .Tag = t_propkey
 
                 End With
                 gv_frmSelector.lvw_Products.Items.Add(t_listitem)
@@ -248,9 +248,9 @@ Partial Module FormHelper
                                                     ' that holds the auto item. ListViewPro_CheckItems
                                                     ' splits on the same character, so neither the
                                                     ' name nor the key may contain it.
-                                                    t_listitem.Tag = CType("@utoitem" & Char.MinValue _
+                                                    t_listitem.Tag = "@utoitem" & Char.MinValue _
                                                                                  & t_autolistviewitem.InstallManager & Char.MinValue _
-                                                                                 & CStr(t_allpacks.Key), String)
+                                                                                 & CStr(t_allpacks.Key)
                                                     gv_frmSelector.lvw_Products.Items.Add(t_listitem)
                                                 End If
 
@@ -510,7 +510,7 @@ Partial Module FormHelper
 
                         ' Gestione caso modifica del check sulla versione installatore
                         '---------------------------------------------------------------------------
-                        t_IsVersioneInstallatore = CType(t_productPack.V_product.Trim = CFX_Ver2String(gv_GlobalData.ActiveGIS.InfoSiglaToInstall.V_Installata).Trim, Boolean)
+                        t_IsVersioneInstallatore = t_productPack.V_product.Trim = CFX_Ver2String(gv_GlobalData.ActiveGIS.InfoSiglaToInstall.V_Installata).Trim
 
                         ' The pack is the installed version when its trimmed V_product equals the
                         ' trimmed string of V_Installata.

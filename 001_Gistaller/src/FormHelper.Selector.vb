@@ -179,7 +179,7 @@ Partial Module FormHelper
 
             Call ListviewPro_Init()
 
-            Call Writelog(CStr(True))
+            Call Writelog(True)
             Call PopLog()
             Return True
 
@@ -230,7 +230,7 @@ Partial Module FormHelper
 
 
             '//NOME_INTERNO prodotto selezionato
-            Dim t_myInfoPro As s__InfoProdotto = CType(gv_globaldata.Product.ElencoProdotti(CType(GlobalVars.gv_frmSelector.cbx_Prodotto.SelectedItem.ToString, Object)), s__InfoProdotto)
+            Dim t_myInfoPro As s__InfoProdotto = CType(gv_globaldata.Product.ElencoProdotti(GlobalVars.gv_frmSelector.cbx_Prodotto.SelectedItem.ToString), s__InfoProdotto)
             ' ElencoProdotti is looked up by the combo's displayed text, which InitSelector fills
             ' with BundleDesc, so its keys must match that text exactly. With nothing selected,
             ' SelectedItem is Nothing and the line throws into the Catch. There is no
@@ -242,7 +242,7 @@ Partial Module FormHelper
                     Call ListviewPro_Init()
 
                     If Initialize.InitGistallerPostSelect() = False Then
-                        Call Writelog(CStr(False))
+                        Call Writelog(False)
                         Call PopLog()
                         Return False
                     End If
@@ -252,20 +252,20 @@ Partial Module FormHelper
                     ' In this branch the packs are read before the tree is loaded; in the giserver
                     ' M branch the tree is loaded first.
                     If Storage.Get_ProductPacks(True, gv_globaldata.Paths.Gistaller_P.GistBaseProLstPath, gv_globaldata) = False Then
-                        Call Writelog(CStr(False))
+                        Call Writelog(False)
                         Call PopLog()
                         Return False
                     End If
 
                     If gv_globaldata.Modes.UseLocalInstaller = True Then
                         If TreeViewPro_LoadAll_Sigle(True, True) = False Then
-                            Call Writelog(CStr(False))
+                            Call Writelog(False)
                             Call PopLog()
                             Return False
                         End If
                     Else
                         If TreeViewPro_LoadAll_Sigle(False, False) = False Then
-                            Call Writelog(CStr(False))
+                            Call Writelog(False)
                             Call PopLog()
                             Return False
                         End If
@@ -281,7 +281,7 @@ Partial Module FormHelper
                             Call TreeViewPro_InitSiglaTutte_Root()
                             Call ListviewPro_Init()
                             If Storage.Get_ProductPacks(True, gv_globaldata.Paths.Gistaller_P.GistBaseProLstPath, gv_globaldata) = False Then
-                                Call Writelog(CStr(False))
+                                Call Writelog(False)
                                 Call PopLog()
                                 Return False
                             End If
@@ -291,7 +291,7 @@ Partial Module FormHelper
                             Call RemoteExecute.Get_ExistDirInstalledSigInfo(gv_globaldata)
                             Call TreeViewPro_LoadAll_Sigle(False, True)
                             If Storage.Get_ProductPacks(True, gv_globaldata.Paths.Gistaller_P.GistBaseProLstPath, gv_globaldata) = False Then
-                                Call Writelog(CStr(False))
+                                Call Writelog(False)
                                 Call PopLog()
                                 Return False
                             End If
@@ -306,7 +306,7 @@ Partial Module FormHelper
                     '//read pre_appli.ini if exist
                     Call Writelog("Update_Selector: applicativo #2")
                     If Storage.Get_PreAppli(gv_globaldata) = False Then
-                        Call Writelog(CStr(False))
+                        Call Writelog(False)
                         Call PopLog()
                         Return False
                     End If
@@ -314,7 +314,7 @@ Partial Module FormHelper
                     '//get info directory
                     Call Writelog("Update_Selector: applicativo #3")
                     If RemoteExecute.Get_ExistDirInstalledSigInfo(gv_globaldata) = False Then
-                        Call Writelog(CStr(False))
+                        Call Writelog(False)
                         Call PopLog()
                         Return False
                     End If
@@ -326,7 +326,7 @@ Partial Module FormHelper
                     ' prolst.inf from the applicativo path, then gisroot.ini. A False at any step
                     ' returns before the tree is loaded.
                     If Storage.Get_ProductPacks(False, gv_globaldata.Paths.ServerProListTempPath, gv_globaldata) = False Then
-                        Call Writelog(CStr(False))
+                        Call Writelog(False)
                         Call PopLog()
                         Return False
                     End If
@@ -334,7 +334,7 @@ Partial Module FormHelper
                     '//Get prolst.inf
                     Call Writelog("Update_Selector: applicativo #5")
                     If Storage.Get_ProductPacks(True, gv_globaldata.Paths.Gistaller_P.GistAppliProLstPath, gv_globaldata) = False Then
-                        Call Writelog(CStr(False))
+                        Call Writelog(False)
                         Call PopLog()
                         Return False
                     End If
@@ -342,7 +342,7 @@ Partial Module FormHelper
                     '//read gisroot.ini ----> in gisroot.ini ora c'è il GisSetupOption (default)
                     Call Writelog("Update_Selector: applicativo #5B")
                     If Storage.Get_gisrootini(gv_globaldata, gv_globaldata.Paths.gisrootiniTmpPath) = False Then
-                        Call Writelog(CStr(False))
+                        Call Writelog(False)
                         Call PopLog()
                         Return False
                     End If
@@ -352,13 +352,13 @@ Partial Module FormHelper
                     ' (False, False) otherwise, whereas the GiDesk paths pass (True, True).
                     If gv_globaldata.Modes.UseLocalInstaller = True Then
                         If TreeViewPro_LoadAll_Sigle(False, True) = False Then
-                            Call Writelog(CStr(False))
+                            Call Writelog(False)
                             Call PopLog()
                             Return False
                         End If
                     Else
                         If TreeViewPro_LoadAll_Sigle(False, False) = False Then
-                            Call Writelog(CStr(False))
+                            Call Writelog(False)
                             Call PopLog()
                             Return False
                         End If
@@ -372,12 +372,12 @@ Partial Module FormHelper
             ' Runs after every branch, so the list view is rebuilt from the ProductPacks just
             ' reloaded. It reads GlobalVars.gv_GlobalData rather than the parameter.
             If ListviewPro_Load() = False Then
-                Call Writelog(CStr(False))
+                Call Writelog(False)
                 Call PopLog()
                 Return False
             End If
 
-            Call Writelog(CStr(True))
+            Call Writelog(True)
             Call PopLog()
             Return True
         Catch ex As Exception
@@ -412,7 +412,7 @@ Partial Module FormHelper
                 .Sorting = System.Windows.Forms.SortOrder.None
             End With
 
-            Call Writelog(CStr(True))
+            Call Writelog(True)
             Call PopLog()
             Return True
         Catch ex As Exception
@@ -543,7 +543,7 @@ Partial Module FormHelper
                 .Splitter1.Refresh()
                 .lvw_Products.Refresh()
             End With
-            Call Writelog(CStr(True))
+            Call Writelog(True)
             Call PopLog()
             Return True
         Catch ex As Exception
@@ -563,18 +563,18 @@ Partial Module FormHelper
             Call Writelog("ListViewPro_UpdateVinst_Local()")
 
             If ListviewPro_Load() = False Then
-                Call Writelog(CStr(False))
+                Call Writelog(False)
                 Call PopLog()
                 Return False
             End If
 
             If ListViewPro_UpdateVinst() = False Then
-                Call Writelog(CStr(False))
+                Call Writelog(False)
                 Call PopLog()
                 Return False
             End If
 
-            Call Writelog(CStr(True))
+            Call Writelog(True)
             Call PopLog()
             Return True
 
@@ -602,7 +602,7 @@ Partial Module FormHelper
                 Return False
             End If
 
-            Call Writelog(CStr(True))
+            Call Writelog(True)
             Call PopLog()
             Return True
 

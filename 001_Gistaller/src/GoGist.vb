@@ -350,7 +350,7 @@ Public Module GoGist
             If gv_globaldata.ActiveGIS.SigleDelServer.ContainsKey(Storage.m_CreaNuovaSigla) Then
                 count_sigle_of_server = gv_globaldata.ActiveGIS.SigleDelServer.Count - 1
             Else
-                count_sigle_of_server = CInt(gv_globaldata.ActiveGIS.SigleDelServer.Count)
+                count_sigle_of_server = gv_globaldata.ActiveGIS.SigleDelServer.Count
             End If
 
             Logging.Writelog("n. sigle del server normalizzato: " & count_sigle_of_server.ToString)
@@ -688,7 +688,7 @@ Public Module GoGist
             If gv_globaldata.ActiveGIS.SigleDelServer.ContainsKey(Storage.m_CreaNuovaSigla) Then
                 count_sigle_of_server = gv_globaldata.ActiveGIS.SigleDelServer.Count - 1
             Else
-                count_sigle_of_server = CInt(gv_globaldata.ActiveGIS.SigleDelServer.Count)
+                count_sigle_of_server = gv_globaldata.ActiveGIS.SigleDelServer.Count
             End If
 
             Logging.Writelog("n. sigle del server normalizzato: " & count_sigle_of_server.ToString)

@@ -386,13 +386,13 @@ Module Initialize
             Logging.PushLog()
             Logging.Writelog("ParseStarter")
             '_______________________________________________________________________________________
-            Dim starter As String() = p_cmdline.Split(Convert.ToChar(":"))
+            Dim starter As String() = p_cmdline.Split(":"c)
             ' The branches below read parameters 1 and 2 with And, not AndAlso, so both are always
             ' evaluated. "SETUP,P1" with no third part raises IndexOutOfRangeException, which the
             ' catch sends to AbEnd.
-            Dim starterParms As String() = starter(1).Split(Convert.ToChar(","))
+            Dim starterParms As String() = starter(1).Split(","c)
 
-            Select Case CType(starterParms(0), String).ToUpper
+            Select Case starterParms(0).ToUpper
                 Case "SETUP"
                     '__________________________________________________________________________________
                     ' fase 2 setup 
@@ -558,7 +558,7 @@ Module Initialize
                         ' returned even if a process survived.
                         Exit Do
                     Else
-                        Dim response As MsgBoxResult = MsgBox(p_msg & CType(vbCr, String) & CType(vbLf, String) & "Attendere chiusura manuale applicativi e ripetere ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo)
+                        Dim response As MsgBoxResult = MsgBox(p_msg & vbCr & vbLf & "Attendere chiusura manuale applicativi e ripetere ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo)
                         If response = MsgBoxResult.No Then
                             Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, p_msg)
                         End If
@@ -609,7 +609,7 @@ Module Initialize
                     t_serviceon = False
                 End If
                 If t_serviceon Then
-                    Dim response As MsgBoxResult = MsgBox("E' in esecuzione il menu di GIS." & CType(vbCr, String) & CType(vbLf, String) & "Attendere chiusura manuale applicativi e ripetere ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo)
+                    Dim response As MsgBoxResult = MsgBox("E' in esecuzione il menu di GIS." & vbCr & vbLf & "Attendere chiusura manuale applicativi e ripetere ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo)
                     If response = MsgBoxResult.No Then
                         Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "E' in esecuzione il menu di GIS.")
                     End If
@@ -685,17 +685,17 @@ Module Initialize
                 ' overrides an earlier one. The value is the text between the first and second
                 ' "=": "$_HomeDir=C:\gis" gives "C:\gis", and a further "=" cuts the value short.
                 If RecSeqString.IndexOf("$_HomeDir=") >= 0 Then
-                    Dim arrInput() As String = RecSeqString.Split(CType("=", Char))
+                    Dim arrInput() As String = RecSeqString.Split("="c)
                     gv_GlobalData.Paths.HomeDir = arrInput(1)
                     Logging.Writelog("HomeDir: " & gv_GlobalData.Paths.HomeDir)
                 End If
                 If RecSeqString.IndexOf("$_FullpackDir=") >= 0 Then
-                    Dim arrInput() As String = RecSeqString.Split(CType("=", Char))
+                    Dim arrInput() As String = RecSeqString.Split("="c)
                     gv_GlobalData.Paths.FullpackDir = arrInput(1)
                     Logging.Writelog("FullpackDir: " & gv_GlobalData.Paths.FullpackDir)
                 End If
                 If RecSeqString.IndexOf("$_GisUserAddType=") >= 0 Then
-                    Dim arrInput() As String = RecSeqString.Split(CType("=", Char))
+                    Dim arrInput() As String = RecSeqString.Split("="c)
                     ' The value must be a whole number. Text such as "x" throws
                     ' InvalidCastException, which the catch below sends to AbEnd. A number outside
                     ' the enum is kept as is.
@@ -703,7 +703,7 @@ Module Initialize
                     Logging.Writelog("GisUserAddType: " & gv_GlobalData.Modes.GisUserAddType.ToString)
                 End If
                 If RecSeqString.IndexOf("$_PREREQmode=") >= 0 Then
-                    Dim arrInput() As String = RecSeqString.Split(CType("=", Char))
+                    Dim arrInput() As String = RecSeqString.Split("="c)
                     gv_GlobalData.SetupInfos.PreReqMode = CType(CType(arrInput(1), Int32), e__PreReqMode)
                     Logging.Writelog("PreReqMode: " & gv_GlobalData.SetupInfos.PreReqMode.ToString)
                 End If
@@ -1021,7 +1021,7 @@ Module Initialize
             For ixAss = 0 To assemblies.Length - 1
                 ' Each name is padded with dots to 32 characters so the versions line up: "System"
                 ' gets 26 dots. Longer names are not cut.
-                Logging.Writelog(assemblies(ixAss).GetName().Name.PadRight(32, CType(".", Char)) & ": " & assemblies(ixAss).GetName().Version.ToString())
+                Logging.Writelog(assemblies(ixAss).GetName().Name.PadRight(32, "."c) & ": " & assemblies(ixAss).GetName().Version.ToString())
             Next
             Logging.Writelog(Boolean.TrueString)
             Logging.Writelog("<<<<<___________________________________________________________________________________________________")

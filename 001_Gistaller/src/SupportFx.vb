@@ -146,20 +146,20 @@ Public Module SupportFx
 			lpv_installata = 0
 			lpv_vrelease = 0
 			lpv_vmininum = 0
-			lpv_installata = CInt(p_vinstallata.Major * 1000000)
-			lpv_installata = lpv_installata + CInt(p_vinstallata.Minor * 10000)
-         lpv_installata = lpv_installata + CInt(p_vinstallata.BuildNumber * 100)
-         lpv_installata = lpv_installata + CInt(p_vinstallata.Revision * 1)
+			lpv_installata = p_vinstallata.Major * 1000000
+			lpv_installata = lpv_installata + p_vinstallata.Minor * 10000
+         lpv_installata = lpv_installata + p_vinstallata.BuildNumber * 100
+         lpv_installata = lpv_installata + p_vinstallata.Revision * 1
 
-			lpv_vrelease = CInt(lpv_versPord.Major * 1000000)
-			lpv_vrelease = lpv_vrelease + CInt(lpv_versPord.Minor * 10000)
-         lpv_vrelease = lpv_vrelease + CInt(lpv_versPord.BuildNumber * 100)
-         lpv_vrelease = lpv_vrelease + CInt(lpv_versPord.Revision * 1)
+			lpv_vrelease = lpv_versPord.Major * 1000000
+			lpv_vrelease = lpv_vrelease + lpv_versPord.Minor * 10000
+         lpv_vrelease = lpv_vrelease + lpv_versPord.BuildNumber * 100
+         lpv_vrelease = lpv_vrelease + lpv_versPord.Revision * 1
 
-			lpv_vmininum = CInt(lpv_vminima.Major * 1000000)
-			lpv_vmininum = lpv_vmininum + CInt(lpv_vminima.Minor * 10000)
-         lpv_vmininum = lpv_vmininum + CInt(lpv_vminima.BuildNumber * 100)
-         lpv_vmininum = lpv_vmininum + CInt(lpv_vminima.Revision * 1)
+			lpv_vmininum = lpv_vminima.Major * 1000000
+			lpv_vmininum = lpv_vmininum + lpv_vminima.Minor * 10000
+         lpv_vmininum = lpv_vmininum + lpv_vminima.BuildNumber * 100
+         lpv_vmininum = lpv_vmininum + lpv_vminima.Revision * 1
 
 			GistCore.Logging.Writelog("gistallertype: " & gv_GlobalData.Modes.GistallerType.ToString())
 			GistCore.Logging.Writelog("ProdoccoCompletoCkCount: " & p_ProdottoCompletoCkCount.ToString())
