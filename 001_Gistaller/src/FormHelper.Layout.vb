@@ -144,7 +144,7 @@ Partial Module FormHelper
 
         Catch ex As Exception
             ' If AbEnd returns, the function ends without a Return and yields False.
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, GistCore.eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
 
 
@@ -202,7 +202,7 @@ Partial Module FormHelper
             End If
 
         Catch ex As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, GistCore.eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
 
     End Function
@@ -237,7 +237,7 @@ Partial Module FormHelper
             End If
 
         Catch ex As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, GistCore.eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
 
     End Function
@@ -266,7 +266,7 @@ Partial Module FormHelper
             Return True
 
         Catch ex As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, GistCore.eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
 
 
@@ -505,7 +505,7 @@ Partial Module FormHelper
         Catch ex As Exception
             ' Every path above returns True, so a False result can only come from here, if
             ' AbEnd returns.
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, GistCore.eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
 
 
@@ -573,7 +573,7 @@ Partial Module FormHelper
             Return True
 
         Catch ex As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, GistCore.eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
 
     End Function

@@ -29,7 +29,7 @@ Partial Friend Module FormHelper
             ' were actually stored.
             Logging.Writelog("Nuovo valore .EnableWizard: " & p_newvalue.ToString)
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Sub
     ''' <summary>
@@ -42,7 +42,7 @@ Partial Friend Module FormHelper
             gv_GlobalData.UIforms.UIoptions.ForceShowNew = p_newvalue
             Logging.Writelog("Nuovo valore .ForceShowNew: " & p_newvalue.ToString)
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Sub
     ''' <summary>
@@ -55,7 +55,7 @@ Partial Friend Module FormHelper
             gv_GlobalData.UIforms.UIoptions.EnableSigSelection = p_newvalue
             Logging.Writelog("Nuovo valore .EnableSigSelection: " & p_newvalue.ToString)
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Sub
     ''' <summary>
@@ -68,7 +68,7 @@ Partial Friend Module FormHelper
             gv_GlobalData.UIforms.UIoptions.UserSettings = p_newvalue
             Logging.Writelog("Nuovo valore .UserSettings: " & p_newvalue.ToString)
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Sub
 #End Region
@@ -138,7 +138,7 @@ Partial Friend Module FormHelper
             Logging.PopLog()
             Return x_report
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
             Return String.Empty
         End Try
     End Function
@@ -166,7 +166,7 @@ Partial Friend Module FormHelper
             Logging.PopLog()
             Return False
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
             Return False
         End Try
     End Function
@@ -215,7 +215,7 @@ Partial Friend Module FormHelper
                 col = 0
                 sortmode = e__SortMode.Az
             Catch ex As Exception
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
             End Try
         End Sub
         Sub New(ByVal p_column As Integer, ByVal p_sortmode As e__SortMode)
@@ -227,7 +227,7 @@ Partial Friend Module FormHelper
                     sortmode = e__SortMode.Az
                 End If
             Catch ex As Exception
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
             End Try
         End Sub
         ''' <summary>
@@ -248,7 +248,7 @@ Partial Friend Module FormHelper
                         Return Compare_String(x, y)
                 End Select
             Catch ex As Exception
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
             End Try
         End Function
         ''' <summary>
@@ -299,7 +299,7 @@ Partial Friend Module FormHelper
                         End If
                 End Select
             Catch ex As Exception
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
             End Try
             Return x_ret
         End Function
@@ -323,7 +323,7 @@ Partial Friend Module FormHelper
                         End If
                 End Select
             Catch ex As Exception
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
             End Try
             Return x_ret
         End Function
@@ -351,7 +351,7 @@ Partial Friend Module FormHelper
                         End If
                 End Select
             Catch ex As Exception
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
             End Try
             Return x_ret
         End Function

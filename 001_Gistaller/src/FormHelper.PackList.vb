@@ -56,7 +56,7 @@ Partial Module FormHelper
                 m_NewPackProcessed = True
             ElseIf Not m_NewPackProcessed Then
                 Logging.Writelog("Ordine di selezione pacchi errato")
-                Terminate.AbEnd(gv_GlobalData, 1, , , , "Ordine di selezione pacchi errato")
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, , , , "Ordine di selezione pacchi errato")
             End If
 
             ' Valuta se aggiungere item
@@ -93,7 +93,7 @@ Partial Module FormHelper
                                     And t_productpack.SubProdotto = gv_GlobalData.Product.SubProdottoInstaller
             Else
                 Logging.Writelog("[>>>ERROR<<<] Impossibile applicare filtro selezione listview")
-                Terminate.AbEnd(gv_GlobalData, 1, , , , "Impossibile applicare filtro selezione listview")
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, , , , "Impossibile applicare filtro selezione listview")
             End If
 
 
@@ -136,7 +136,7 @@ Partial Module FormHelper
             Logging.Writelog(Boolean.TrueString) : Logging.PopLog()
             Return t_rtn
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, , Terminate.GetTraceInfos(ex), ex.Message)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, , Terminate.GetTraceInfos(ex), ex.Message)
             Return Nothing
         End Try
     End Function
@@ -269,7 +269,7 @@ Partial Module FormHelper
             Loop
             Logging.Writelog(Boolean.TrueString) : Logging.PopLog() : Return True
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, , Terminate.GetTraceInfos(ex), ex.Message)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, , Terminate.GetTraceInfos(ex), ex.Message)
         End Try
     End Function
 
@@ -399,7 +399,7 @@ Partial Module FormHelper
 
             Logging.Writelog(Boolean.TrueString) : Logging.PopLog() : Return True
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, , Terminate.GetTraceInfos(ex), ex.Message)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, , Terminate.GetTraceInfos(ex), ex.Message)
         End Try
     End Function
 
@@ -613,7 +613,7 @@ Partial Module FormHelper
             End If
 
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, , Terminate.GetTraceInfos(ex), ex.Message)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, , Terminate.GetTraceInfos(ex), ex.Message)
         End Try
     End Function
 

@@ -35,7 +35,7 @@ Partial Module FormHelper
             ' Only a single pack is handled. The loop below leaves t_packing holding the last pack
             ' enumerated, and its Name drives the rest of this method.
             If GlobalVars.gv_GlobalData.Product.ProductPacks.Count <> 1 Then
-                Call Terminate.AbEnd(GlobalVars.gv_GlobalData, 1, Nothing, Nothing, Nothing, "Numero pacchi non gestito: " & GlobalVars.gv_GlobalData.Product.ProductPacks.Count.ToString)
+                Call Terminate.AbEnd(GlobalVars.gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "Numero pacchi non gestito: " & GlobalVars.gv_GlobalData.Product.ProductPacks.Count.ToString)
             End If
             Dim t_hashtable As IDictionaryEnumerator
             t_hashtable = GlobalVars.gv_GlobalData.Product.ProductPacks.GetEnumerator
@@ -184,7 +184,7 @@ Partial Module FormHelper
             Return True
 
         Catch ex As Exception
-            Call Terminate.AbEnd(GlobalVars.gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Call Terminate.AbEnd(GlobalVars.gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
         End Try
 
     End Function
@@ -381,7 +381,7 @@ Partial Module FormHelper
             Call PopLog()
             Return True
         Catch ex As Exception
-            Call Terminate.AbEnd(gv_globaldata, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Call Terminate.AbEnd(gv_globaldata, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Function
 #End Region
@@ -416,7 +416,7 @@ Partial Module FormHelper
             Call PopLog()
             Return True
         Catch ex As Exception
-            Call Terminate.AbEnd(GlobalVars.gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Call Terminate.AbEnd(GlobalVars.gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Function
 
@@ -547,7 +547,7 @@ Partial Module FormHelper
             Call PopLog()
             Return True
         Catch ex As Exception
-            Call Terminate.AbEnd(GlobalVars.gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Call Terminate.AbEnd(GlobalVars.gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Function
 
@@ -579,7 +579,7 @@ Partial Module FormHelper
             Return True
 
         Catch ex As Exception
-            Call Terminate.AbEnd(GlobalVars.gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Call Terminate.AbEnd(GlobalVars.gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
         End Try
 
     End Function
@@ -607,7 +607,7 @@ Partial Module FormHelper
             Return True
 
         Catch ex As Exception
-            Call Terminate.AbEnd(GlobalVars.gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Call Terminate.AbEnd(GlobalVars.gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Function
 #End Region

@@ -76,7 +76,7 @@ Partial Friend Module FormHelper
             Return True
         Catch ex As Exception
             ' If AbEnd returns, the function falls through and returns the default False.
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Function
 
@@ -144,7 +144,7 @@ Partial Friend Module FormHelper
                 Case Else
                     ' If AbEnd returns, NomeIpServer keeps its previous value and processing
                     ' continues.
-                    AbEnd(gv_globaldata, 1, Nothing, Nothing, Nothing, "Modo selezione server sconosciuto: " & gv_globaldata.UIforms.TipoSelectNomeIPserver.ToString)
+                    AbEnd(gv_globaldata, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "Modo selezione server sconosciuto: " & gv_globaldata.UIforms.TipoSelectNomeIPserver.ToString)
             End Select
 
 
@@ -269,10 +269,10 @@ Partial Friend Module FormHelper
                 Select Case gv_globaldata.Modes.UseLocalInstaller
                     Case True
                         If gv_globaldata.Modes.UseLocalInstaller = True Then
-                            AbEnd(gv_globaldata, 0, Nothing, Nothing, "E' necessario riavviare il PC e rieseguire l'installatore", "OSserver needs to reboot")
+                            AbEnd(gv_globaldata, eAbendStatus.NormalEnding, Nothing, Nothing, "E' necessario riavviare il PC e rieseguire l'installatore", "OSserver needs to reboot")
                         End If
                     Case Else
-                        AbEnd(gv_globaldata, 0, Nothing, Nothing, "E' necessario riavviare il server di GIS e rieseguire l'installatore", "OSserver needs to reboot")
+                        AbEnd(gv_globaldata, eAbendStatus.NormalEnding, Nothing, Nothing, "E' necessario riavviare il server di GIS e rieseguire l'installatore", "OSserver needs to reboot")
                 End Select
             End If
 
@@ -301,7 +301,7 @@ Partial Friend Module FormHelper
                     Case Enums.e__UIWizardMode.GisWiz
                         MsgBox("Eseguire di nuovo 'SELEZIONA'.", MsgBoxStyle.SystemModal Or MsgBoxStyle.Information)
                     Case Else
-                        AbEnd(gv_globaldata, 1, Nothing, Nothing, Nothing,
+                        AbEnd(gv_globaldata, eAbendStatus.ProgramError, Nothing, Nothing, Nothing,
                               "Anomalia, wizard non gestito: " & gv_globaldata.Modes.UIWizardMode.ToString)
                 End Select
             End If
@@ -311,7 +311,7 @@ Partial Friend Module FormHelper
             Return True
 
         Catch ex As Exception
-            AbEnd(gv_globaldata, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_globaldata, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Function
 #End Region
@@ -540,7 +540,7 @@ Partial Friend Module FormHelper
             Return True
 
         Catch ex As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Function
 #End Region
@@ -572,7 +572,7 @@ Partial Friend Module FormHelper
             PopLog()
             Return True
         Catch ex As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Function
 
@@ -651,7 +651,7 @@ Partial Friend Module FormHelper
             Return True
 
         Catch ex As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Function
 
@@ -690,7 +690,7 @@ Partial Friend Module FormHelper
             Return True
 
         Catch ex As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Function
 

@@ -116,7 +116,7 @@ Partial Module FormHelper
 
         Catch ex As Exception
             ' If AbEnd returns, the function falls through and yields False, the default Boolean.
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Function
 
@@ -194,7 +194,7 @@ Partial Module FormHelper
             Return True
 
         Catch ex As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Function
 
@@ -243,7 +243,7 @@ Partial Module FormHelper
             Return True
 
         Catch ex As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Function
 
@@ -274,7 +274,7 @@ Partial Module FormHelper
             Return True
 
         Catch ex As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Function
 
@@ -397,7 +397,7 @@ Partial Module FormHelper
             Return False
 
         Catch ex As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Function
 
@@ -415,7 +415,7 @@ Partial Module FormHelper
             Return LoopAutoActivateSigla(p_sigla)
 
         Catch ex As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Function
 
@@ -457,7 +457,7 @@ Partial Module FormHelper
             Return Nothing
 
         Catch ex As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
             Return Nothing
         End Try
     End Function
@@ -521,7 +521,7 @@ Partial Module FormHelper
             Return True
 
         Catch ex As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Function
 
@@ -570,7 +570,7 @@ Partial Module FormHelper
             Return True
 
         Catch ex As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Function
 
@@ -597,7 +597,7 @@ Partial Module FormHelper
             Return True
 
         Catch ex As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Function
 #Region "UTILITA REGISTRY PREREQ SERVER/LOCALE"
@@ -618,7 +618,7 @@ Partial Module FormHelper
             End With
 
         Catch ex As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
 
     End Sub
@@ -662,7 +662,7 @@ Partial Module FormHelper
 
 
         Catch ex As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
 
     End Sub

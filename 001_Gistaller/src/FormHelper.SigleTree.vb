@@ -32,7 +32,7 @@ Partial Module FormHelper
             ' Returns True whatever the dialog result.
             Return True
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message)
             Return False
         End Try
     End Function
@@ -129,7 +129,7 @@ Partial Module FormHelper
             PopLog()
             Return True
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message)
         End Try
     End Function
 
@@ -158,7 +158,7 @@ Partial Module FormHelper
             PopLog()
             Return t_sortmode
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message)
         End Try
     End Function
 
@@ -197,7 +197,7 @@ Partial Module FormHelper
             PopLog()
             Return True
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message)
         End Try
     End Function
 
@@ -224,7 +224,7 @@ Partial Module FormHelper
             PopLog()
             Return True
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message)
         End Try
     End Function
 
@@ -255,7 +255,7 @@ Partial Module FormHelper
             PopLog()
             Return True
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message)
         End Try
     End Function
 
@@ -393,7 +393,7 @@ Partial Module FormHelper
             PopLog()
             Return True
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message)
         End Try
     End Function
 
@@ -430,7 +430,7 @@ Partial Module FormHelper
             PopLog()
             Return True
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message)
         End Try
     End Function
 
@@ -472,7 +472,7 @@ Partial Module FormHelper
                 Return True
             End With
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message)
         End Try
     End Function
 
@@ -532,7 +532,7 @@ Partial Module FormHelper
             PopLog()
             Return True
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message)
         End Try
     End Function
 

@@ -33,34 +33,34 @@ Module Initialize
             ' SHOW ASSEMBLY NELLA ROUTINE DI ENTRY POINT
             '_______________________________________________________________________________________
             If Not ShowAssembly() Then
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "Impossibile accedere all'elenco degli assembly attivi")
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "Impossibile accedere all'elenco degli assembly attivi")
             End If
             '_______________________________________________________________________________________
             '
             ' ENSURE GISTALLER RUNNING SINGLE INSTANCE
             '_______________________________________________________________________________________
             If IstanzeMenuGIStaller() Then
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "E' in esecuzione un'altra installazione di GIS")
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "E' in esecuzione un'altra installazione di GIS")
             End If
 
             If IstanzeMenuGIS() Then
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "E' in esecuzione il menu di GIS")
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "E' in esecuzione il menu di GIS")
             End If
 
             ' Each of these calls keeps asking until the named process is gone or the user answers
             ' No, in which case AbEnd is called inside IstanzeXretry.
             If IstanzeXretry("acuthin", "E' in esecuzione AcuThin.") Then
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "E' in esecuzione un'instanza di Acuthin")
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "E' in esecuzione un'instanza di Acuthin")
             End If
             If IstanzeXretry("wrun32", "E' in esecuzione il runtime AcuCobol.") Then
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "E' in esecuzione un'instanza del runtime AcuCobol")
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "E' in esecuzione un'instanza del runtime AcuCobol")
             End If
             If IstanzeXretry("sview", "E' in esecuzione il visualizzatore delle stampe.") Then
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "E' in esecuzione un'instanza di SwiftView")
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "E' in esecuzione un'instanza di SwiftView")
             End If
 
             If IstanzeXretry("GiDeskMenu", "E' in esecuzione il Menu di GIS.") Then
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "E' in esecuzione il Menu di GIS")
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "E' in esecuzione il Menu di GIS")
             End If
 
             '______________________________________________________________________________________
@@ -68,7 +68,7 @@ Module Initialize
             ' GISTALLER LOCKER
             '_______________________________________________________________________________________
             If Not Set_GistallerLock() Then
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "Impossibile cancellare i files temporanei")
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "Impossibile cancellare i files temporanei")
             End If
 
             ' The result is ignored. With an empty message IstanzeXretry kills matching GisAssist
@@ -105,21 +105,21 @@ Module Initialize
             ' ANALISI COMMAND LINE PARAMETERS
             '_______________________________________________________________________________________
             If Not Get_CommandParms() Then
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "Errore in elaborazione parametri di avvio")
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "Errore in elaborazione parametri di avvio")
             End If
             '_______________________________________________________________________________________
             '
             ' ANALISI GISBOOT.INI
             '_______________________________________________________________________________________
             If Not Get_BootParms() Then
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "Errore in elaborazione di 'gisboot.ini'")
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "Errore in elaborazione di 'gisboot.ini'")
             End If
             '_______________________________________________________________________________________
             '
             ' ANALISI GIST.INI
             '_______________________________________________________________________________________
             If Not Get_GistIniParms() Then
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "Errore in elaborazione di 'gist.ini'")
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "Errore in elaborazione di 'gist.ini'")
             End If
             '_______________________________________________________________________________________
             '
@@ -130,7 +130,7 @@ Module Initialize
             If Not ResetCOBOLDefs() Then
                 ' ResetCOBOLDefs branches on the GistallerType set by Get_GistIniParms, so it must
                 ' stay after that call.
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "Errore in reimpostazione tipo COBOL")
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "Errore in reimpostazione tipo COBOL")
             End If
             '_______________________________________________________________________________________
             '
@@ -142,7 +142,7 @@ Module Initialize
             ' necessaria in fase di cambio versione
             '_______________________________________________________________________________________
             If Not MakeDirs() Then
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "Errore in creazione directory")
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "Errore in creazione directory")
             End If
 
             '
@@ -152,12 +152,12 @@ Module Initialize
             ' installations() mancano
             '_______________________________________________________________________________________
             If Not InstalledInfos.GetInstallationInfo(gv_GlobalData) Then
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "Errore in elaborazioni informazioni di installazione")
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "Errore in elaborazioni informazioni di installazione")
             End If
 
             ' copia centrale
             If Not Storage.Get_EleProdIni(gv_GlobalData, False) Then
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "Errore in elaborazione di 'elencoprodotti.ini'")
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "Errore in elaborazione di 'elencoprodotti.ini'")
             End If
             ' By this point StartingMode always comes from ParseStarter, since every run that gets
             ' this far carried a starter argument.
@@ -166,7 +166,7 @@ Module Initialize
             ' ROUTINE CENTRALIZZATA STORAGE
             '
             If Not Storage.Get_GistSettings(gv_GlobalData) Then
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "Errore in elaborazione di 'GistSettings.ini'")
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "Errore in elaborazione di 'GistSettings.ini'")
             End If
 
             ' se in gist tools, va eseguita in modo particolare gistlproappli.ini
@@ -174,12 +174,12 @@ Module Initialize
                 ' Exactly one product list is loaded: the AppliPro list when its file exists,
                 ' otherwise the BasePro list.
                 If Not Storage.Get_ProductPacks(True, gv_GlobalData.Paths.Gistaller_P.GistAppliProLstPath, gv_GlobalData) Then
-                    Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "Errore in elaborazione di: " & gv_GlobalData.Paths.Gistaller_P.GistAppliProLstPath)
+                    Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "Errore in elaborazione di: " & gv_GlobalData.Paths.Gistaller_P.GistAppliProLstPath)
                 End If
                 'in installaz. pull di aggiornamento moduli, va eseguita in modo standard
             Else
                 If Not Storage.Get_ProductPacks(True, gv_GlobalData.Paths.Gistaller_P.GistBaseProLstPath, gv_GlobalData) Then
-                    Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "Errore in elaborazione di: " & gv_GlobalData.Paths.Gistaller_P.GistBaseProLstPath)
+                    Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "Errore in elaborazione di: " & gv_GlobalData.Paths.Gistaller_P.GistBaseProLstPath)
                 End If
             End If
 
@@ -203,10 +203,10 @@ Module Initialize
             ' Nel main di Select gestito l'unwindig della logica condizionale a struttura mista 
             '_______________________________________________________________________________________
             If Not FormHelper.TryBestUIWizard(False) Then
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "Errore in determinazione tipo wizard")
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "Errore in determinazione tipo wizard")
             End If
             If Not FormHelper.InitSelector() Then
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "Errore in inizializzazione from di selezione")
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "Errore in inizializzazione from di selezione")
             End If
             Logging.Writelog(Boolean.TrueString)
             '_______________________________________________________________________________________
@@ -222,7 +222,7 @@ Module Initialize
         Catch ex As Exception
             ' If AbEnd returns, the function falls through and yields False, the default for a
             ' Boolean function.
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
         End Try
 
 
@@ -258,7 +258,7 @@ Module Initialize
             '
             Return True
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
         End Try
         '
     End Function
@@ -307,7 +307,7 @@ Module Initialize
                     cmdSeq = cmdSeq + " - " + Environment.GetCommandLineArgs(ii)
                 Next
                 MsgBox("Parametri: " & cmdSeq, MsgBoxStyle.Critical + MsgBoxStyle.SystemModal, GistCoreGlobal.GistallerTitle)
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, Nothing)
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, Nothing)
 
             End If
             '________________________________________________________________________________
@@ -332,7 +332,7 @@ Module Initialize
                     End If
                 Else
                     MsgBox("Opzione di avvio sconosciuta: " + Environment.GetCommandLineArgs(ii), MsgBoxStyle.Critical + MsgBoxStyle.SystemModal, GistCoreGlobal.GistallerTitle)
-                    Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, Nothing)
+                    Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, Nothing)
                 End If
             Next
             '________________________________________________________________________________
@@ -366,7 +366,7 @@ Module Initialize
             ' Shows the whole command line so the argument that failed parsing is visible next to
             ' the trace.
             MsgBox("Linea comando: " & Environment.CommandLine, MsgBoxStyle.Critical)
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
             Return Nothing
         End Try
 
@@ -407,7 +407,7 @@ Module Initialize
                         Return True
                     Else
                         MsgBox("Opzione di avvio sconosciuta: " + p_cmdline, MsgBoxStyle.Critical + MsgBoxStyle.SystemModal, GistCoreGlobal.GistallerTitle)
-                        Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, Nothing)
+                        Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, Nothing)
                     End If
                     '_______________________________________________________________________________________
                     '
@@ -447,20 +447,20 @@ Module Initialize
                         Return True
                     Else
                         MsgBox("Opzione di avvio sconosciuta: " + p_cmdline, MsgBoxStyle.Critical + MsgBoxStyle.SystemModal, GistCoreGlobal.GistallerTitle)
-                        Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, Nothing)
+                        Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, Nothing)
                     End If
                     '_______________________________________________________________________________________
                     '
                 Case Else
                     ' default parms
                     MsgBox("Opzione di avvio sconosciuta: " + p_cmdline, MsgBoxStyle.Critical + MsgBoxStyle.SystemModal, GistCoreGlobal.GistallerTitle)
-                    Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, Nothing)
+                    Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, Nothing)
             End Select
             ' Reached only if AbEnd returns; Nothing converts to False here.
             Return Nothing
 
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
             Return Nothing
 
         End Try
@@ -497,7 +497,7 @@ Module Initialize
             '
             '
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
             Return Nothing
         End Try
     End Function
@@ -560,7 +560,7 @@ Module Initialize
                     Else
                         Dim response As MsgBoxResult = MsgBox(p_msg & vbCr & vbLf & "Attendere chiusura manuale applicativi e ripetere ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo)
                         If response = MsgBoxResult.No Then
-                            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, p_msg)
+                            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, p_msg)
                         End If
                     End If
                 Else
@@ -573,7 +573,7 @@ Module Initialize
             Logging.PopLog()
             Return False
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
             Return Nothing
         End Try
     End Function
@@ -611,7 +611,7 @@ Module Initialize
                 If t_serviceon Then
                     Dim response As MsgBoxResult = MsgBox("E' in esecuzione il menu di GIS." & vbCr & vbLf & "Attendere chiusura manuale applicativi e ripetere ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo)
                     If response = MsgBoxResult.No Then
-                        Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "E' in esecuzione il menu di GIS.")
+                        Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "E' in esecuzione il menu di GIS.")
                     End If
                 Else
                     Exit Do
@@ -623,7 +623,7 @@ Module Initialize
 
             '
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
             Return Nothing
         End Try
     End Function
@@ -723,11 +723,11 @@ Module Initialize
                     ' This line may hold exactly one "=" and exactly four fields separated by "|";
                     ' anything else goes to AbEnd.
                     If arrInput.Length <> 2 Then
-                        Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "Invalid Boot Line")
+                        Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "Invalid Boot Line")
                     End If
                     Dim OSinfoFields() As String = arrInput(1).Split("|"c)
                     If OSinfoFields.Length <> 4 Then
-                        Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "Invalid Boot Line")
+                        Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "Invalid Boot Line")
                     End If
                     ' Fields are read by position. Each is "name:value" and the name is ignored.
                     ' "$_OSinfo=a:9|b:1|c:0|d:label" gives architecture 9, product 1, service pack
@@ -772,7 +772,7 @@ Module Initialize
             '_______________________________________________________________________________________
             Return True
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
             Return Nothing
         End Try
     End Function
@@ -789,7 +789,7 @@ Module Initialize
             Logging.Writelog("Inipath: " & gv_GlobalData.Paths.Gistaller_P.GistIniPath)
             '
             If Not File.Exists(gv_GlobalData.Paths.Gistaller_P.GistIniPath) Then
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "Impossibile accedere al file: " & gv_GlobalData.Paths.Gistaller_P.GistIniPath)
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "Impossibile accedere al file: " & gv_GlobalData.Paths.Gistaller_P.GistIniPath)
             End If
             ' gist.ini: dichiara tipo di base
             '
@@ -814,7 +814,7 @@ Module Initialize
                     gv_GlobalData.Modes.GistallerType = e__GistallerType.ProgettoCert
                 Case Else
                     '
-                    Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "gTipoGist sconosciuto: " & GisTipoTmp)
+                    Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "gTipoGist sconosciuto: " & GisTipoTmp)
                     '
             End Select
             Logging.Writelog("gv_GlobalData.Modes.GistallerType: " & gv_GlobalData.Modes.GistallerType.ToString)
@@ -824,7 +824,7 @@ Module Initialize
             Return True
 
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
             Return Nothing
         End Try
 
@@ -857,7 +857,7 @@ Module Initialize
             Return True
 
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
             Return Nothing
         End Try
     End Function
@@ -939,7 +939,7 @@ Module Initialize
                 Case e__GistallerType.ProgettoCert
                     Storage.Set_ActiveCOBOL(gv_GlobalData, gv_GlobalData.ActiveGIS.COBOL.SetLine, Logging.GistallerLogFile, False)
                 Case Else
-                    Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, "Tipo installatore non definito", Nothing)
+                    Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, "Tipo installatore non definito", Nothing)
             End Select
             '
             Select Case gv_GlobalData.Modes.GistallerType
@@ -960,7 +960,7 @@ Module Initialize
                             ' not read, so this call runs whatever the user chose.
                             gv_GlobalData.ReAssignGlobalVars()
                         Case Else
-                            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, "Tipo SelCobolMode non definito", Nothing)
+                            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, "Tipo SelCobolMode non definito", Nothing)
                     End Select
             End Select
             '
@@ -969,7 +969,7 @@ Module Initialize
             Return True
 
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
             Return Nothing
         End Try
 
@@ -1000,7 +1000,7 @@ Module Initialize
             Return True
 
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
             Return Nothing
         End Try
 
@@ -1029,7 +1029,7 @@ Module Initialize
             Return True
 
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
             Return Nothing
         End Try
 
@@ -1053,7 +1053,7 @@ Module Initialize
             Return True
 
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
             Return Nothing
         End Try
 

@@ -20,7 +20,7 @@ Module Installer
             '>>> CONFERMA
             If Not UserAccepted() Then
                 WriteLog(Boolean.TrueString)
-                AbEnd(gv_GlobalData, 1, Nothing, Nothing, "Installazione interrotta dall'Utente.", Nothing)
+                AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, "Installazione interrotta dall'Utente.", Nothing)
             End If
             Application.DoEvents()
             '>>> INITIALIZE GISTALLER
@@ -79,7 +79,7 @@ Module Installer
 
         Catch ex As System.Exception
             ' Every step funnels unexpected exceptions to AbEnd with the trace.
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
 
     End Function
@@ -144,7 +144,7 @@ Module Installer
                         Case "GistAppli"
                         Case "GisFileSer"
                         Case Else
-                            AbEnd(p_GlobalData, 1, Nothing, Nothing, Nothing, "Modulo di installazione sconosciuto: " & productpack.DllModule)
+                            AbEnd(p_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "Modulo di installazione sconosciuto: " & productpack.DllModule)
                     End Select
                 End If
 
@@ -158,7 +158,7 @@ Module Installer
             Return True
 
         Catch ex As System.Exception
-            AbEnd(p_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(p_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
 
     End Function
@@ -204,7 +204,7 @@ Module Installer
             Return True
 
         Catch ex As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
 
     End Function
@@ -248,7 +248,7 @@ Module Installer
             Return True
 
         Catch ex As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
 
     End Function
@@ -315,7 +315,7 @@ Module Installer
             Return True
 
         Catch ex As System.Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
 
     End Function
@@ -476,7 +476,7 @@ Module Installer
 
                     Case "GisFileSer"
                     Case Else
-                        AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "Modulo di installazione sconosciuto: " & productpack2.DllModule)
+                        AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "Modulo di installazione sconosciuto: " & productpack2.DllModule)
                 End Select
             Next
 
@@ -485,7 +485,7 @@ Module Installer
             Return True
 
         Catch ex As System.Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
 
     End Function
@@ -507,7 +507,7 @@ Module Installer
             ' The wait form is closed before AbEnd so it does not stay on screen over the error.
             If Not GistCore.RemoteExecute.GistUserLocks_GetSet(gv_GlobalData) Then
                 frm_Wait.Close()
-                GistCore.Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, Nothing)
+                GistCore.Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, Nothing)
             End If
             frm_Wait.Close()
             WriteLog(Boolean.TrueString)
@@ -515,7 +515,7 @@ Module Installer
             Return True
 
         Catch ex As System.Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
 
     End Function
@@ -630,7 +630,7 @@ Module Installer
             Return True
 
         Catch ex As System.Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
 
     End Function

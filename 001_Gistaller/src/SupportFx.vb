@@ -95,7 +95,7 @@ Public Module SupportFx
 		Catch ex As Exception
 
 			GistCore.Terminate.AbEnd(GlobalVars.gv_GlobalData, _
-											 1, , _
+											 GistCore.eAbendStatus.ProgramError, , _
 											 GistCore.Terminate.GetTraceInfos(ex), ex.Message)
 
 		End Try
@@ -249,7 +249,7 @@ Public Module SupportFx
 
       Catch ex As Exception
 			GistCore.Terminate.AbEnd(GlobalVars.gv_GlobalData, _
-											 1, , _
+											 GistCore.eAbendStatus.ProgramError, , _
 											 GistCore.Terminate.GetTraceInfos(ex), ex.Message)
       End Try
 

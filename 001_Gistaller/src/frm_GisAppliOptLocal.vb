@@ -52,7 +52,7 @@ Public Class frm_GisAppliOptLocal
 
         Catch ex As Exception
 
-            AbEnd(GlobalVars.gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(GlobalVars.gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
 
         End Try
 
@@ -81,7 +81,7 @@ Public Class frm_GisAppliOptLocal
 
         Catch ex As Exception
 
-            AbEnd(GlobalVars.gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(GlobalVars.gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
 
         End Try
     End Sub
@@ -100,7 +100,7 @@ Public Class frm_GisAppliOptLocal
 
         Catch ex As Exception
 
-            AbEnd(GlobalVars.gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(GlobalVars.gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
 
         End Try
     End Sub
@@ -116,7 +116,7 @@ Public Class frm_GisAppliOptLocal
 
         Catch ex As Exception
 
-            AbEnd(GlobalVars.gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(GlobalVars.gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
 
         End Try
     End Sub
@@ -214,7 +214,7 @@ Public Class frm_GisAppliOptLocal
 
         Catch ex As Exception
 
-            AbEnd(GlobalVars.gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(GlobalVars.gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
 
         End Try
     End Sub
@@ -276,7 +276,7 @@ Public Class frm_GisAppliOptLocal
 
         Catch ex As Exception
 
-            AbEnd(GlobalVars.gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(GlobalVars.gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
 
         End Try
     End Sub
@@ -286,7 +286,7 @@ Public Class frm_GisAppliOptLocal
             GlobalVars.gv_SplashScreen.tmr_Refresh.Enabled = True
 
         Catch ex As Exception
-            AbEnd(GlobalVars.gv_GlobalData, 1, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
+            AbEnd(GlobalVars.gv_GlobalData, eAbendStatus.ProgramError, Nothing, GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Sub
 End Class

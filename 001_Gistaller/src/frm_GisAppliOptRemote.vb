@@ -52,7 +52,7 @@ Partial Public Class frm_GisAppliOptRemote
 
 		Catch ex As Exception
 
-			Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+			Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
 
 		End Try
 
@@ -70,7 +70,7 @@ Partial Public Class frm_GisAppliOptRemote
             bNoValidation = True
             Me.Close()
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
         End Try
 
     End Sub
@@ -89,7 +89,7 @@ Partial Public Class frm_GisAppliOptRemote
 
             Me.Close()
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
         End Try
 
     End Sub
@@ -145,7 +145,7 @@ Partial Public Class frm_GisAppliOptRemote
                 e.Cancel = False
             End If
         Catch ex As Exception
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Sub
 
@@ -233,7 +233,7 @@ Partial Public Class frm_GisAppliOptRemote
 
         Catch ex As Exception
 
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
 
         End Try
 

@@ -129,7 +129,7 @@ Partial Public Class frm_Gistaller
                         ' and only then is AbEnd called with code 1.
                         MsgBox("Tipo avvio wizard non definito: " & gv_GlobalData.Modes.UIWizardMode.ToString,
                                MsgBoxStyle.Critical)
-                        Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, Nothing) ' /* Exit Now */
+                        Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, Nothing) ' /* Exit Now */
 
                 End Select
 
@@ -144,13 +144,13 @@ Partial Public Class frm_Gistaller
             ' logged here is the one that was being run.
             Logging.Writelog("Error!! Exited cycle, wizmode is: " & gv_GlobalData.Modes.UIWizardMode.ToString)
 
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, "Chiusura anomala dell'installatore")
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "Chiusura anomala dell'installatore")
 
         Catch ex As Exception
 
             ' Any exception from the starters or from the loop ends with code 1, with the
             ' trace info and message passed to AbEnd.
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
         End Try
     End Sub
 
@@ -266,7 +266,7 @@ Partial Public Class frm_Gistaller
             If Initialize.InitGistaller() = False Then
                 ' From this point the log is running, so failures go through AbEnd with code 1
                 ' instead of Environment.Exit.
-                Terminate.AbEnd(gv_GlobalData, 1, Nothing, Nothing, Nothing, Nothing)
+                Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, Nothing)
             End If
 
             ' /*------------------------------------------------------------*/
@@ -308,7 +308,7 @@ Partial Public Class frm_Gistaller
         Catch ex As Exception
             ' If AbEnd returns, execution reaches the end of the function and it returns the
             ' default False. Load then exits with code 2.
-            Terminate.AbEnd(gv_GlobalData, 1, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+            Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Terminate.GetTraceInfos(ex), ex.Message, Nothing)
         End Try
 
 

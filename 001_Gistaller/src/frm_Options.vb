@@ -62,7 +62,7 @@ Public Class frm_Options
             End Select
 
         Catch exception As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(exception), exception.Message, Nothing)
+            AbEnd(gv_GlobalData, GistCore.eAbendStatus.ProgramError, Nothing, GetTraceInfos(exception), exception.Message, Nothing)
         End Try
 
 
@@ -84,7 +84,7 @@ Public Class frm_Options
                 RaiseEvent Set_EnableWizard(False)
             End If
         Catch exception As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(exception), exception.Message, Nothing)
+            AbEnd(gv_GlobalData, GistCore.eAbendStatus.ProgramError, Nothing, GetTraceInfos(exception), exception.Message, Nothing)
         End Try
 
     End Sub
@@ -97,7 +97,7 @@ Public Class frm_Options
                 RaiseEvent Set_ForceShowNew(False)
             End If
         Catch exception As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(exception), exception.Message, Nothing)
+            AbEnd(gv_GlobalData, GistCore.eAbendStatus.ProgramError, Nothing, GetTraceInfos(exception), exception.Message, Nothing)
         End Try
 
     End Sub
@@ -113,7 +113,7 @@ Public Class frm_Options
                     RaiseEvent Set_UserSettings(e__UserSettings.ALL_USERS)
             End Select
         Catch exception As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(exception), exception.Message, Nothing)
+            AbEnd(gv_GlobalData, GistCore.eAbendStatus.ProgramError, Nothing, GetTraceInfos(exception), exception.Message, Nothing)
         End Try
     End Sub
 
@@ -126,7 +126,7 @@ Public Class frm_Options
                 RaiseEvent Set_EnableSigSelection(False)
             End If
         Catch exception As Exception
-            AbEnd(gv_GlobalData, 1, Nothing, GetTraceInfos(exception), exception.Message, Nothing)
+            AbEnd(gv_GlobalData, GistCore.eAbendStatus.ProgramError, Nothing, GetTraceInfos(exception), exception.Message, Nothing)
         End Try
 
 

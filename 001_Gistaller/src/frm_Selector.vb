@@ -95,7 +95,7 @@ Public Class frm_Selector
     ' cast below.
     If Not GV_GlobalData.Product.ElencoProdotti.ContainsKey(GV_GlobalData.Product.SelectedName) Then
       MsgBox("Componente non presente nell'elenco prodotti: " & GV_GlobalData.Product.SelectedName, MsgBoxStyle.Exclamation)
-      GistCore.Terminate.AbEnd(GV_GlobalData, 1, Nothing, Nothing, Nothing, Nothing)
+      GistCore.Terminate.AbEnd(GV_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, Nothing)
     End If
     Logging.WriteLog("cbx_Prodotto_SelectedIndexChanged #1")
     GV_GlobalData.Product.InfoProdottoAttivo = CType(GV_GlobalData.Product.ElencoProdotti(GV_GlobalData.Product.SelectedName), GisTypeLib.Structures.s__InfoProdotto)
@@ -109,7 +109,7 @@ Public Class frm_Selector
     PopLog()
 
     Catch ex As Exception
-      GistCore.Terminate.AbEnd(GV_GlobalData, 1, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+      GistCore.Terminate.AbEnd(GV_GlobalData, eAbendStatus.ProgramError, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
     End Try
 
   End Sub
@@ -143,7 +143,7 @@ Public Class frm_Selector
     End If
 
     Catch ex As Exception
-      GistCore.Terminate.AbEnd(GV_GlobalData, 1, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+      GistCore.Terminate.AbEnd(GV_GlobalData, eAbendStatus.ProgramError, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
     End Try
   End Sub
 
@@ -171,7 +171,7 @@ Public Class frm_Selector
       End If
 
     Catch ex As Exception
-      GistCore.Terminate.AbEnd(GV_GlobalData, 1, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+      GistCore.Terminate.AbEnd(GV_GlobalData, eAbendStatus.ProgramError, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
     End Try
   End Sub
 
@@ -224,7 +224,7 @@ Public Class frm_Selector
       PopLog()
 
     Catch ex As Exception
-      GistCore.Terminate.AbEnd(GV_GlobalData, 1, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+      GistCore.Terminate.AbEnd(GV_GlobalData, eAbendStatus.ProgramError, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
     End Try
   End Sub
 
@@ -256,7 +256,7 @@ Public Class frm_Selector
       PopLog()
 
     Catch ex As Exception
-      GistCore.Terminate.AbEnd(GV_GlobalData, 1, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+      GistCore.Terminate.AbEnd(GV_GlobalData, eAbendStatus.ProgramError, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
     End Try
   End Sub
 
@@ -281,7 +281,7 @@ Public Class frm_Selector
       PopLog()
 
     Catch ex As Exception
-      GistCore.Terminate.AbEnd(GV_GlobalData, 1, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+      GistCore.Terminate.AbEnd(GV_GlobalData, eAbendStatus.ProgramError, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
     End Try
   End Sub
 
@@ -354,7 +354,7 @@ Public Class frm_Selector
       PopLog()
 
     Catch ex As Exception
-      GistCore.Terminate.AbEnd(GV_GlobalData, 1, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+      GistCore.Terminate.AbEnd(GV_GlobalData, eAbendStatus.ProgramError, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
       Exit Sub
     End Try
 
@@ -396,7 +396,7 @@ Public Class frm_Selector
       PopLog()
 
     Catch ex As Exception
-      GistCore.Terminate.AbEnd(GV_GlobalData, 1, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+      GistCore.Terminate.AbEnd(GV_GlobalData, eAbendStatus.ProgramError, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
     End Try
   End Sub
 
@@ -471,7 +471,7 @@ Public Class frm_Selector
       PopLog()
 
     Catch ex As Exception
-      GistCore.Terminate.AbEnd(GV_GlobalData, 1, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+      GistCore.Terminate.AbEnd(GV_GlobalData, eAbendStatus.ProgramError, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
     End Try
 
   End Sub
@@ -540,7 +540,7 @@ Public Class frm_Selector
       PopLog()
 
     Catch ex As Exception
-      GistCore.Terminate.AbEnd(GV_GlobalData, 1, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+      GistCore.Terminate.AbEnd(GV_GlobalData, eAbendStatus.ProgramError, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
     End Try
   End Sub
 
@@ -570,7 +570,7 @@ Public Class frm_Selector
       Me.Refresh()
 
     Catch ex As Exception
-      GistCore.Terminate.AbEnd(GV_GlobalData, 1, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+      GistCore.Terminate.AbEnd(GV_GlobalData, eAbendStatus.ProgramError, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
     End Try
   End Sub
 
@@ -609,7 +609,7 @@ Public Class frm_Selector
       Me.Hide()         ' Invisibilizzo..
 
     Catch ex As Exception
-      GistCore.Terminate.AbEnd(GV_GlobalData, 1, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+      GistCore.Terminate.AbEnd(GV_GlobalData, eAbendStatus.ProgramError, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
     End Try
   End Sub
 
@@ -660,7 +660,7 @@ Public Class frm_Selector
     PopLog()
 
     Catch ex As Exception
-      GistCore.Terminate.AbEnd(GV_GlobalData, 1, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+      GistCore.Terminate.AbEnd(GV_GlobalData, eAbendStatus.ProgramError, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
     End Try
   End Sub
 
@@ -684,7 +684,7 @@ Public Class frm_Selector
         Me.TopLevel = False   ' for being enabled the focus to switch over pendant windows
         Me.Activate()
         Me.Refresh()
-        GistCore.Terminate.AbEnd(GV_GlobalData, 0, Nothing, Nothing, Nothing, Nothing)   ' closes the app
+        GistCore.Terminate.AbEnd(GV_GlobalData, eAbendStatus.NormalEnding, Nothing, Nothing, Nothing, Nothing)   ' closes the app
       End If
 
       ' DefaultButton2 makes No the default, so pressing Enter does not quit.
@@ -705,7 +705,7 @@ Public Class frm_Selector
       PopLog()
 
     Catch ex As Exception
-      GistCore.Terminate.AbEnd(GV_GlobalData, 1, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+      GistCore.Terminate.AbEnd(GV_GlobalData, eAbendStatus.ProgramError, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
     End Try
   End Sub
 
@@ -745,7 +745,7 @@ Public Class frm_Selector
       Me.Refresh()
 
     Catch ex As Exception
-      GistCore.Terminate.AbEnd(GV_GlobalData, 1, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+      GistCore.Terminate.AbEnd(GV_GlobalData, eAbendStatus.ProgramError, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
     End Try
   End Sub
   

@@ -39,7 +39,7 @@ Public Class frm_ServerList
 
     Catch ex As Exception
 
-      GistCore.Terminate.AbEnd(GlobalVars.gv_GlobalData, 1, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+      GistCore.Terminate.AbEnd(GlobalVars.gv_GlobalData, GistCore.eAbendStatus.ProgramError, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
 
     End Try
 
@@ -55,7 +55,7 @@ Public Class frm_ServerList
 
     Catch ex As Exception
 
-      GistCore.Terminate.AbEnd(GlobalVars.gv_GlobalData, 1, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+      GistCore.Terminate.AbEnd(GlobalVars.gv_GlobalData, GistCore.eAbendStatus.ProgramError, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
 
     End Try
 
@@ -70,7 +70,7 @@ Public Class frm_ServerList
 
     Catch ex As Exception
 
-      GistCore.Terminate.AbEnd(GlobalVars.gv_GlobalData, 1, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+      GistCore.Terminate.AbEnd(GlobalVars.gv_GlobalData, GistCore.eAbendStatus.ProgramError, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
 
     End Try
 
@@ -96,7 +96,7 @@ Public Class frm_ServerList
 
     Catch ex As Exception
 
-      GistCore.Terminate.AbEnd(GlobalVars.gv_GlobalData, 1, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+      GistCore.Terminate.AbEnd(GlobalVars.gv_GlobalData, GistCore.eAbendStatus.ProgramError, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
 
     End Try
 
@@ -120,7 +120,7 @@ Public Class frm_ServerList
 
     Catch ex As Exception
 
-      GistCore.Terminate.AbEnd(GlobalVars.gv_GlobalData, 1, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+      GistCore.Terminate.AbEnd(GlobalVars.gv_GlobalData, GistCore.eAbendStatus.ProgramError, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
 
     End Try
 
@@ -141,7 +141,7 @@ Public Class frm_ServerList
 
     Catch ex As Exception
 
-      GistCore.Terminate.AbEnd(GlobalVars.gv_GlobalData, 1, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
+      GistCore.Terminate.AbEnd(GlobalVars.gv_GlobalData, GistCore.eAbendStatus.ProgramError, Nothing, GistCore.Terminate.GetTraceInfos(ex), ex.Message, Nothing)
 
     End Try
 

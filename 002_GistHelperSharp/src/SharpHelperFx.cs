@@ -73,7 +73,7 @@ namespace GistHelperSharp
       {
         // Any failure, including a denied Machine write, goes to the central handler, so false is
         // returned only if AbEnd comes back.
-        Terminate.AbEnd(p_GlobalData, 1, TerminateOpt, Terminate.GetTraceInfos(exc), exc.Message, null);
+        Terminate.AbEnd(p_GlobalData, (int)eAbendStatus.ProgramError, TerminateOpt, Terminate.GetTraceInfos(exc), exc.Message, null);
         return false;
       }
     }
