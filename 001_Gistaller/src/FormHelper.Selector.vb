@@ -486,7 +486,7 @@ Partial Module FormHelper
                                         If t_canShow = True Then
                                             ' The tag built below joins "@utoitem", the
                                             ' InstallManager and the owning standard item's key
-                                            ' with Chr(0) separators. Readers split on Chr(0), so
+                                            ' with Char.MinValue separators. Readers split on it, so
                                             ' none of those values may contain that character.
                                             t_listviewitem = New ListViewItem(t_autoItem.Desc.Trim, 0)
                                             t_listviewitem.SubItems.Add(t_autoItem.Versione.Trim)
@@ -495,7 +495,7 @@ Partial Module FormHelper
                                             t_listviewitem.SubItems.Add(t_autoItem.Minima)
                                             t_listviewitem.SubItems.Add(t_autoItem.Data)
                                             'aggiungo 2 proprietà al tag : -autoitem e installmanagername
-                                            t_listviewitem.Tag = "@utoitem" & Chr(0) & t_autoItem.InstallManager & Chr(0) & t_addItemResult.x_key
+                                            t_listviewitem.Tag = "@utoitem" & Char.MinValue & t_autoItem.InstallManager & Char.MinValue & t_addItemResult.x_key
                                             Call Writelog("Assegna al tag dell'auto-item" & t_count.ToString & " la key: " & t_listviewitem.Tag.ToString)
                                             GlobalVars.gv_frmSelector.lvw_Products.Items.Add(t_listviewitem)
                                             GlobalVars.gv_frmSelector.lvw_Products.Items(t_count).Checked = False

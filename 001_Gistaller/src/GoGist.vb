@@ -1208,7 +1208,7 @@ Public Module GoGist
                     .WindowStyle = ProcessWindowStyle.Normal
                     ' Any double quotes are stripped so the working directory is a plain path,
                     ' even if the combined folder name carried quotes.
-                    .WorkingDirectory = dirgistudioauto.Replace(Chr(34), String.Empty)
+                    .WorkingDirectory = dirgistudioauto.Replace(ControlChars.Quote, String.Empty)
                     .UseShellExecute = False
                 End With
                 ' Start comes only after every check has passed and the environment variables are

@@ -293,7 +293,7 @@ Module Initialize
             ' log.
             If Environment.GetCommandLineArgs.GetUpperBound(0) = 0 Then
                 ' aggiorna il numero dell'ultimo valore
-                MsgBox("(C) 2005 - 2017 Example Soft srl" & Chr(13) & Chr(10) & GistCoreGlobal.GistallerTitle & Chr(13) & Chr(10) & GistCoreGlobal.GistallerVersion)
+                MsgBox("(C) 2005 - 2017 Example Soft srl" & vbCrLf & GistCoreGlobal.GistallerTitle & vbCrLf & GistCoreGlobal.GistallerVersion)
                 ' 
                 System.Environment.Exit(0)
             End If
@@ -558,7 +558,7 @@ Module Initialize
                         ' returned even if a process survived.
                         Exit Do
                     Else
-                        Dim response As MsgBoxResult = MsgBox(p_msg & vbCr & vbLf & "Attendere chiusura manuale applicativi e ripetere ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo)
+                        Dim response As MsgBoxResult = MsgBox(p_msg & vbCrLf & "Attendere chiusura manuale applicativi e ripetere ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo)
                         If response = MsgBoxResult.No Then
                             Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, p_msg)
                         End If
@@ -609,7 +609,7 @@ Module Initialize
                     t_serviceon = False
                 End If
                 If t_serviceon Then
-                    Dim response As MsgBoxResult = MsgBox("E' in esecuzione il menu di GIS." & vbCr & vbLf & "Attendere chiusura manuale applicativi e ripetere ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo)
+                    Dim response As MsgBoxResult = MsgBox("E' in esecuzione il menu di GIS." & vbCrLf & "Attendere chiusura manuale applicativi e ripetere ?", MsgBoxStyle.Question + MsgBoxStyle.YesNo)
                     If response = MsgBoxResult.No Then
                         Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, "E' in esecuzione il menu di GIS.")
                     End If

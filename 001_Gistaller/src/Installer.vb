@@ -498,18 +498,18 @@ Module Installer
 
             WriteLog("Controllo utenti...")
 
-            Dim frm_Wait As frm_Starting
-            frm_Wait = New frm_Starting
-            frm_Wait.lbl_Infos.Text = "Controllo utenti..."
-            frm_Wait.Show()
-            frm_Wait.Activate()
-            frm_Wait.Refresh()
+            Dim frmWait As frm_Starting
+            frmWait = New frm_Starting
+            frmWait.lbl_Infos.Text = "Controllo utenti..."
+            frmWait.Show()
+            frmWait.Activate()
+            frmWait.Refresh()
             ' The wait form is closed before AbEnd so it does not stay on screen over the error.
             If Not GistCore.RemoteExecute.GistUserLocks_GetSet(gv_GlobalData) Then
-                frm_Wait.Close()
+                frmWait.Close()
                 GistCore.Terminate.AbEnd(gv_GlobalData, eAbendStatus.ProgramError, Nothing, Nothing, Nothing, Nothing)
             End If
-            frm_Wait.Close()
+            frmWait.Close()
             WriteLog(Boolean.TrueString)
             PopLog()
             Return True

@@ -114,11 +114,11 @@ Public Module SupportFx
 													  ByRef p_ProdottoCompletoCkCount As Integer, _
 													  ByRef p_explain As String) As Boolean
 
-		Dim lpv_versPord As New GisTypeLib.Structures.s__Version
+		Dim lpv_versProd As New GisTypeLib.Structures.s__Version
 		Dim lpv_vminima As New GisTypeLib.Structures.s__Version
 		Dim lpv_installata As Integer
 		Dim lpv_vrelease As Integer
-		Dim lpv_vmininum As Integer
+		Dim lpv_vminimum As Integer
 		Try
 			GistCore.Logging.PushLog()
 			GistCore.Logging.Writelog("Fx_IsInstallRequired")
@@ -136,7 +136,7 @@ Public Module SupportFx
 				End If
 			End If
 
-			lpv_versPord = GisHelperFx.CommonFX.CFX_String2Ver(p_propack.V_product)
+			lpv_versProd = GisHelperFx.CommonFX.CFX_String2Ver(p_propack.V_product)
 			lpv_vminima = GisHelperFx.CommonFX.CFX_String2Ver(p_propack.V_Minime)
 
 			' Verifica se la versione installata è minore della release.
@@ -145,21 +145,21 @@ Public Module SupportFx
          ' In caso affermativo la connsigliamo 
 			lpv_installata = 0
 			lpv_vrelease = 0
-			lpv_vmininum = 0
+			lpv_vminimum = 0
 			lpv_installata = p_vinstallata.Major * 1000000
 			lpv_installata = lpv_installata + p_vinstallata.Minor * 10000
          lpv_installata = lpv_installata + p_vinstallata.BuildNumber * 100
          lpv_installata = lpv_installata + p_vinstallata.Revision * 1
 
-			lpv_vrelease = lpv_versPord.Major * 1000000
-			lpv_vrelease = lpv_vrelease + lpv_versPord.Minor * 10000
-         lpv_vrelease = lpv_vrelease + lpv_versPord.BuildNumber * 100
-         lpv_vrelease = lpv_vrelease + lpv_versPord.Revision * 1
+			lpv_vrelease = lpv_versProd.Major * 1000000
+			lpv_vrelease = lpv_vrelease + lpv_versProd.Minor * 10000
+         lpv_vrelease = lpv_vrelease + lpv_versProd.BuildNumber * 100
+         lpv_vrelease = lpv_vrelease + lpv_versProd.Revision * 1
 
-			lpv_vmininum = lpv_vminima.Major * 1000000
-			lpv_vmininum = lpv_vmininum + lpv_vminima.Minor * 10000
-         lpv_vmininum = lpv_vmininum + lpv_vminima.BuildNumber * 100
-         lpv_vmininum = lpv_vmininum + lpv_vminima.Revision * 1
+			lpv_vminimum = lpv_vminima.Major * 1000000
+			lpv_vminimum = lpv_vminimum + lpv_vminima.Minor * 10000
+         lpv_vminimum = lpv_vminimum + lpv_vminima.BuildNumber * 100
+         lpv_vminimum = lpv_vminimum + lpv_vminima.Revision * 1
 
 			GistCore.Logging.Writelog("gistallertype: " & gv_GlobalData.Modes.GistallerType.ToString())
 			GistCore.Logging.Writelog("ProdoccoCompletoCkCount: " & p_ProdottoCompletoCkCount.ToString())
@@ -226,11 +226,11 @@ Public Module SupportFx
 				Return False
 			End If
 
-			GistCore.Logging.Writelog("Confronta installata,minima: " & lpv_installata.ToString & "," & lpv_vmininum.ToString)
+			GistCore.Logging.Writelog("Confronta installata,minima: " & lpv_installata.ToString & "," & lpv_vminimum.ToString)
 			' An installed version below the package's minimum cannot be upgraded by this package.
-			If lpv_installata < lpv_vmininum Then
+			If lpv_installata < lpv_vminimum Then
 				GistCore.Logging.Writelog("non deve installare")
-				p_explain &= "Il rilascio (" & lpv_vrelease.ToString & ") richiede una versione minima (" & lpv_vmininum.ToString & ") maggiore o uguale a quella installata (" & lpv_installata.ToString & "), non può essere selezionato." & vbCrLf
+				p_explain &= "Il rilascio (" & lpv_vrelease.ToString & ") richiede una versione minima (" & lpv_vminimum.ToString & ") maggiore o uguale a quella installata (" & lpv_installata.ToString & "), non può essere selezionato." & vbCrLf
 				GistCore.Logging.Writelog(Boolean.FalseString)
 				GistCore.Logging.PopLog()
 				Return False

@@ -24,7 +24,7 @@ Public Class frm_GisAppliOptLocal
 
     Private Sub but_FolderBrowser_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles but_FolderBrowser.Click
 
-        Dim directoyOut As String
+        Dim directoryOut As String
 
         Try
 
@@ -40,13 +40,13 @@ Public Class frm_GisAppliOptLocal
                 Exit Sub
             End If
 
-            directoyOut = fbd_Directory.SelectedPath
+            directoryOut = fbd_Directory.SelectedPath
 
-            If directoyOut Is Nothing Then
+            If directoryOut Is Nothing Then
                 Exit Sub
             End If
 
-            txt_AppDirectory.Text = directoyOut
+            txt_AppDirectory.Text = directoryOut
             txt_AppDirectory.Refresh()
 
 

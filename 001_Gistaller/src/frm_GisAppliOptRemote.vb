@@ -209,12 +209,12 @@ Partial Public Class frm_GisAppliOptRemote
                 End If
             Next
 
-            Dim ent_2 As System.Collections.IDictionaryEnumerator = gv_GlobalData.ActiveGIS.Installazioni.GetEnumerator
+            Dim t_enum As System.Collections.IDictionaryEnumerator = gv_GlobalData.ActiveGIS.Installazioni.GetEnumerator
             Dim installation As s__Installation_SiglaIni
 
-            While ent_2.MoveNext
+            While t_enum.MoveNext
 
-                installation = ent_2.Value
+                installation = t_enum.Value
                 Logging.Writelog("checking: " & installation.Sigla.ToUpper)
 
                 ' Both sides are upper-cased, so a name that differs from an existing installation

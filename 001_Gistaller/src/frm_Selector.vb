@@ -688,7 +688,7 @@ Public Class frm_Selector
       End If
 
       ' DefaultButton2 makes No the default, so pressing Enter does not quit.
-      If MsgBox("L'installazione non è stata completata," & ChrW(13) & ChrW(10) & _
+      If MsgBox("L'installazione non è stata completata," & vbCrLf & _
                 "si desidera uscire ugualmente ?", _
                         MsgBoxStyle.Critical + MsgBoxStyle.Question + MsgBoxStyle.YesNo + MsgBoxStyle.DefaultButton2) = MsgBoxResult.Yes Then
 
@@ -729,7 +729,7 @@ Public Class frm_Selector
       gv_frm_ShowInfo = New frm_ShowInfo
       With gv_frm_ShowInfo
         ' The environment report and the dependency report are joined with CR LF.
-        .rtb_Text.Text = s_AdminReport & ChrW(13) & ChrW(10) & GV_GlobalData.UIforms.DependencyReport
+        .rtb_Text.Text = s_AdminReport & vbCrLf & GV_GlobalData.UIforms.DependencyReport
         .TopMost = True
 
         .Activate()
