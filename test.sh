@@ -5,5 +5,5 @@ cd "$(dirname "$0")"
 dotnet build Gistaller.slnx
 packages=$(dotnet nuget locals global-packages --list | sed 's/^global-packages: //')
 xvfb-run -a env MONO_IOMAP=all mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" \
-  001_Gistaller/tests/bin/Debug/net48/Gistaller.Tests.dll \
-  002_GistHelperSharp/tests/bin/Debug/net48/GistHelperSharp.Tests.dll
+  Gistaller/tests/bin/Debug/net48/Gistaller.Tests.dll \
+  GistHelperSharp/tests/bin/Debug/net48/GistHelperSharp.Tests.dll
