@@ -484,7 +484,7 @@ Public Class frm_Selector
   ''' <remarks></remarks>
   Public Sub but_NetBrowser_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles but_NetBrowser.Click
     '----------------------------------------------------------------
-    Dim gv_dizPCGis As SortedList
+    Dim dizPCGis As SortedList
 
     Try
       PushLog()
@@ -497,12 +497,12 @@ Public Class frm_Selector
       System.Windows.Forms.Application.DoEvents()
 
       ' Lista server
-      gv_dizPCGis = GistCore.CoreSupportFx.GetPCList(GV_GlobalData)
+      dizPCGis = GistCore.CoreSupportFx.GetPCList(GV_GlobalData)
 
       m_ServerListForm = New frm_ServerList       ' Form modale
       m_ServerListForm.FormTitle = "Selezionare il server dell'applicativo GIS"
       With m_ServerListForm
-        Dim enumServer As IDictionaryEnumerator = gv_dizPCGis.GetEnumerator()
+        Dim enumServer As IDictionaryEnumerator = dizPCGis.GetEnumerator()
         While enumServer.MoveNext()
           ' Each value is expected as "name@text". A value without '@' makes index 1 throw into
           ' the Catch.
@@ -717,7 +717,7 @@ Public Class frm_Selector
   ''' <remarks></remarks>
   Private Sub but_ShowSignal_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles but_ShowSignal.Click
     '----------------------------------------------------------------
-    Dim gv_frm_ShowInfo As frm_ShowInfo
+    Dim frmShowInfo As frm_ShowInfo
 
     Try
       ' Minimised for the modal report window, and restored below with TopMost set again.
@@ -726,8 +726,8 @@ Public Class frm_Selector
       ' Report sulla consistenza dell'ambiente ------------
       Dim s_AdminReport As String = FormHelper.Set_AdminReport()
 
-      gv_frm_ShowInfo = New frm_ShowInfo
-      With gv_frm_ShowInfo
+      frmShowInfo = New frm_ShowInfo
+      With frmShowInfo
         ' The environment report and the dependency report are joined with CR LF.
         .rtb_Text.Text = s_AdminReport & vbCrLf & GV_GlobalData.UIforms.DependencyReport
         .TopMost = True
